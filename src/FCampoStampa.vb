@@ -1,0 +1,3 @@
+Class FCampoStampa
+
+End Class
