@@ -463,7 +463,7 @@ Class FMain
     End Sub
 
     Private Sub BarButtonItem9_ItemClick(sender As Object, e As ItemClickEventArgs) Handles BarButtonItem9.ItemClick
-        Dim nf As New FListTemplate
+        Dim nf As New FAddons
         nf.MdiParent = Me
         nf.Show()
     End Sub

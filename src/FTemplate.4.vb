@@ -14,7 +14,6 @@ Imports System.Drawing.Drawing2D
 Partial Friend Class FTemplate
     Inherits DevExpress.XtraEditors.XtraForm
 
-    Public Property Template As Dictionary(Of String, Object)
 
 
     Private Sub BarButtonItem3_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles BarButtonItem3.ItemClick

@@ -47,6 +47,29 @@ Namespace My.Resources
         End Property
         
         '''<summary>
+        '''  JSON dictionary of the texts that CNT.TR looks up.
+        '''</summary>
+        Friend ReadOnly Property EN() As String
+            Get
+                Return ResourceManager.GetString("EN", resourceCulture)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property scissors32() As System.Drawing.Bitmap
+            Get
+                Dim obj As Object = ResourceManager.GetObject("scissors32", resourceCulture)
+                Return CType(obj,System.Drawing.Bitmap)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property vuoto32() As System.Drawing.Bitmap
+            Get
+                Dim obj As Object = ResourceManager.GetObject("vuoto32", resourceCulture)
+                Return CType(obj,System.Drawing.Bitmap)
+            End Get
+        End Property
+        
+        '''<summary>
         '''  Cerca una risorsa localizzata di tipo System.Drawing.Bitmap.
         '''</summary>
         Friend ReadOnly Property access_lock_open() As System.Drawing.Bitmap
