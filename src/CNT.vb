@@ -432,7 +432,8 @@ Class CNT
 
             SvuotaTEMPUPDATE()
             Dim VersioneInstallata As Double = SistemaNumeroVersione(Application.ProductVersion)
-            Dim request As HttpWebRequest = CreaConnessioneHTTP("https://updates.vendor.example/_updates/?ext=zip")
+            Dim U As String = If(Settaggi.ContainsKey("UPDATESERVER"), Settaggi("UPDATESERVER"), "https://updates.vendor.example/_updates/")
+            Dim request As HttpWebRequest = CreaConnessioneHTTP(U & "?ext=zip")
 
             Dim response As HttpWebResponse = request.GetResponse()
             Dim reader = New StreamReader(response.GetResponseStream)
@@ -470,7 +471,7 @@ Class CNT
             If FileUpdate <> "" And Versione > VersioneInstallata Then
                 NomeFileEXEUpdate = SmontaPercorso(FileUpdate)
                 Dim wclient As New WebClient()
-                wclient.DownloadFile("https://updates.vendor.example/_updates/" & FileUpdate, PercorsoTempUpdate & FileUpdate)
+                wclient.DownloadFile(U & FileUpdate, PercorsoTempUpdate & FileUpdate)
                 Using zip1 As ZipFile = ZipFile.Read(PercorsoTempUpdate & FileUpdate)
                     For Each Voce As ZipEntry In zip1
                         If PercorsoDentroCartella(PercorsoTempUpdate, Voce.FileName) Then

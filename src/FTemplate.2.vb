@@ -139,6 +139,13 @@ Partial Friend Class FTemplate
     End Function
 
     ''' <summary>
+    ''' The package holds permission values as JSON numbers.
+    ''' </summary>
+    Public Function RisolviPermesso(ByVal Valore As Newtonsoft.Json.Linq.JToken) As String
+        Return RisolviPermesso(CDbl(Valore))
+    End Function
+
+    ''' <summary>
     ''' Rebuilds the checked combo items from the Permessi names. It must run again whenever
     ''' Permessi changes.
     ''' </summary>

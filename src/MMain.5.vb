@@ -218,4 +218,21 @@ Partial Module MMain
         CodiceBarre = 4
     End Enum
 
+    ''' <summary>
+    ''' The so_fields fieldtype values that the package reading tells apart.
+    ''' </summary>
+    Public Enum TipoCampi
+        SottoTabella = 20
+        Lista_Stati = 21
+    End Enum
+
+    ' MMain.2.vb imports NT for these; an Imports can't name an instance, so they are reached here.
+    Public Function NPAR(Valore As String) As String
+        Return NT.NPAR(Valore)
+    End Function
+
+    Public Function DECRIPTA(sOut As String, Optional ByVal Chiave As String = "") As String
+        Return NT.DECRIPTA(sOut, Chiave)
+    End Function
+
 End Module
