@@ -45,6 +45,8 @@ Partial Class CTabella
         Me.GridView9.Appearance.Row.Options.UseFont = True
         Me.GridView9.GridControl = Me.GridControl9
         Me.GridView9.Name = "GridView9"
+        Me.GridView9.OptionsBehavior.Editable = False
+        Me.GridView9.OptionsView.ColumnAutoWidth = False
         Me.GridView9.OptionsView.ShowAutoFilterRow = True
         Me.GridView9.OptionsView.ShowGroupPanel = False
         '

@@ -29,23 +29,12 @@ Friend Class CTabella
     End Sub
 
     ''' <summary>
-    ''' Shows the collected rows with one grid column per value name.
+    ''' Shows the collected rows, one read-only column per value name, each as wide as its content.
     ''' </summary>
     Public Sub Aggiorna()
-        GridView9.BeginDataUpdate()
         GridControl9.DataSource = Dati
-        GridView9.Columns.Clear()
-        For Each Colonna As DataColumn In Dati.Columns
-            Dim gc As New DevExpress.XtraGrid.Columns.GridColumn
-            gc.Caption = Colonna.ColumnName
-            gc.FieldName = Colonna.ColumnName
-            gc.OptionsColumn.AllowEdit = False
-            gc.Visible = True
-            gc.VisibleIndex = GridView9.Columns.Count
-            gc.Width = 150
-            GridView9.Columns.Add(gc)
-        Next
-        GridView9.EndDataUpdate()
+        GridView9.PopulateColumns()
+        GridView9.BestFitColumns()
     End Sub
 
 End Class

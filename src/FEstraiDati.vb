@@ -1,6 +1,7 @@
 Imports DevExpress.XtraEditors.Controls
 Imports Ionic.Zip
 Imports Newtonsoft.Json
+Imports System.Text.RegularExpressions
 
 Friend Class FEstraiDati
     Public PercorsoDatabase As String = ""
@@ -72,8 +73,9 @@ Friend Class FEstraiDati
 
             tabella = NT.Tabella(ButtonEdit1.Text, CNN)
             If IsNothing(tabella) Then VisualizzaErrore(Errore.MessaggioErrore) : Exit Sub
-            ' A table with an empty name counts as a failed query, and it is cleared so export
-            ' finds nothing.
+            ' The queried table is the one named after FROM. A query without one counts as failed,
+            ' and the table is cleared so export finds nothing.
+            tabella.TableName = Regex.Match(ButtonEdit1.Text, "\bfrom\s+\[?([^\s\]]+)", RegexOptions.IgnoreCase).Groups(1).Value
             If tabella.TableName = "" Then tabella = Nothing : VisualizzaErrore("Sql invalid") : Exit Sub
 
             Gridcontrol3.DataSource = tabella
@@ -162,7 +164,7 @@ Friend Class FEstraiDati
                                     DIZIO.Add(DC.ColumnName, NT.CheckValueDBNull(DataRO.Item(DC.ColumnName)))
 
                                 Case "System.Boolean"
-                                    If DataRO.Item(DC.ColumnName) = True Then DIZIO.Add(DC.ColumnName, 0) Else DIZIO.Add(DC.ColumnName, 1)
+                                    If DataRO.Item(DC.ColumnName) = True Then DIZIO.Add(DC.ColumnName, 1) Else DIZIO.Add(DC.ColumnName, 0)
 
                                 Case "System.DateTime"
                                     ' Null dates are written as 0 rather than passed to TidToNum.

@@ -299,6 +299,7 @@ Class FFusioneDB
             For Each chiave1 As String In listchiavi
                 tabellea = MMain.NT.Tabella("SELECT * FROM " & chiave1, CNA)
                 tabelleb = MMain.NT.Tabella("SELECT * FROM " & chiave1, CNB)
+                tabelleb.TableName = chiave1
                 Dim ok As Boolean = False
                 Dim okdata As Boolean = False
                 For Each rigab As DataRow In tabellea.Rows

@@ -474,18 +474,22 @@ Partial Class FTemplate
         'barDockControlTop
         '
         Me.barDockControlTop.Dock = System.Windows.Forms.DockStyle.Top
+        Me.barDockControlTop.Size = New System.Drawing.Size(1200, 30)
         '
         'barDockControlBottom
         '
         Me.barDockControlBottom.Dock = System.Windows.Forms.DockStyle.Bottom
+        Me.barDockControlBottom.Size = New System.Drawing.Size(1200, 0)
         '
         'barDockControlLeft
         '
         Me.barDockControlLeft.Dock = System.Windows.Forms.DockStyle.Left
+        Me.barDockControlLeft.Size = New System.Drawing.Size(0, 730)
         '
         'barDockControlRight
         '
         Me.barDockControlRight.Dock = System.Windows.Forms.DockStyle.Right
+        Me.barDockControlRight.Size = New System.Drawing.Size(0, 730)
         '
         'StandaloneBarDockControl1
         '

@@ -61,13 +61,13 @@ Partial Friend Class FTemplate
                     ' The row is checked again against the selection using VB string comparison; a
                     ' menu item is added only for an exact match.
                     If riga("word") = RC.Selection.Text Then
-                        AddHandler MMain.FM.AggiungiVocePopMenu("Translate -> " & riga("translation"), {"TRADUZIONES", Me, riga("translation")}, My.Resources.Resources.scissors32, True).ItemClick, AddressOf PremoBottonePOP
+                        AddHandler MMain.FM.AggiungiVocePopMenu("Translate -> " & riga("translation"), {"TRADUZIONES", Me, riga("translation")}, My.Resources.Resources.scissors32, True).ItemClick, AddressOf MMain.PremoBottonePOP
                         trovato = True
                     End If
                 Next
                 ' "New Translation" is offered only when no existing entry matched the selection.
                 If Not trovato Then
-                    AddHandler MMain.FM.AggiungiVocePopMenu("New Translation", {"NTRADUZIONES", Me}, My.Resources.Resources.scissors32, True).ItemClick, AddressOf PremoBottonePOP
+                    AddHandler MMain.FM.AggiungiVocePopMenu("New Translation", {"NTRADUZIONES", Me}, My.Resources.Resources.scissors32, True).ItemClick, AddressOf MMain.PremoBottonePOP
                 End If
                 ' The popup opens only when at least one item was added.
                 If MMain.FM.BottoniMenuPop.Count > 0 Then
@@ -83,8 +83,8 @@ Partial Friend Class FTemplate
             Exit Sub
         End If
         Try
-            ' Tag(1) holds the saved print as a dictionary whose "blocchi" list carries base64 MS
-            ' Word bytes in "corpo".
+            ' Tag(1) holds the saved print as a dictionary whose "blocchi" list carries base64 bytes
+            ' in the editor's internal format in "corpo", as selection and save use them.
             Dim nc = CType(StampaAttuale.Tag(1), Dictionary(Of String, Object))
             Dim blocchicont As Integer = 0
             ' Saved blocks are matched to Blocchi by position; more saved blocks than editors
@@ -94,7 +94,7 @@ Partial Friend Class FTemplate
                 Dim doc As Byte() = Convert.FromBase64String(s("corpo").ToString)
                 ' Contents are reset before loading the saved bytes into the block.
                 Blocchi(blocchicont).Testo.ResetContents()
-                Blocchi(blocchicont).Testo.Load(doc, BinaryStreamType.MSWord)
+                Blocchi(blocchicont).Testo.Load(doc, BinaryStreamType.InternalFormat)
                 Blocchi(blocchicont).Testo.Enabled = True
                 blocchicont += 1
             Next

@@ -1,5 +1,6 @@
 Imports Newtonsoft.Json
 Imports Newtonsoft.Json.Linq
+Imports TemplateBuilderN4.MMain.TipOggetto
 
 Partial Module MMain
 
@@ -64,21 +65,13 @@ Partial Module MMain
             Next
             If P.ContainsKey("actions") Or Azioni.Count > 0 Then P("actions") = Azioni
 
-            ' Scripts and prints go back into sync_box from the elements still in the accordions:
-            ' the saved script text is encrypted again with the rest of the body, and a print gets
-            ' its edited blocks and SQL strings.
+            ' Prints and scripts go back into sync_box from the elements still in the accordions: a
+            ' print with its edited blocks and SQL strings, a script with its saved text encrypted
+            ' again with the rest of its body.
             If Not P.ContainsKey("sync_box") Then P("sync_box") = New JArray
             Dim SB As JArray = P("sync_box")
-            For Each E In FormTemplate.AccordionControl2.Elements
-                If Not TypeOf E.Tag Is Object() Then Continue For
-                Dim X As JObject = CType(E.Tag(0), JObject).DeepClone
-                Dim C As JObject = JObject.Parse(X("cvalues").ToString)
-                Dim Corpo As New Dictionary(Of String, Object)(CType(E.Tag(4), Dictionary(Of String, Object)))
-                Corpo("BODY") = E.Tag(1)
-                C("scriptbody") = NT.CRIPTA(JsonConvert.SerializeObject(Corpo), "")
-                X("cvalues") = C.ToString(Formatting.None)
-                SB.Add(X)
-            Next
+            ' Entries a merged package brought in are in the accordions too.
+            For Each X In SB.Where(Function(V) {"so_prints", "so_scriptslua"}.Contains(Valore(V, "tablename"))).ToList : X.Remove() : Next
             For Each E In FormTemplate.AccordionControl1.Elements
                 If Not TypeOf E.Tag Is Object() Then Continue For
                 Dim X As JObject = CType(E.Tag(0), JObject).DeepClone
@@ -86,6 +79,16 @@ Partial Module MMain
                 Dim W As JObject = JObject.Parse(JsonConvert.SerializeObject(E.Tag(1)))
                 PreparaBlocchi(FormTemplate, W)
                 C("printwindows") = W.ToString(Formatting.None)
+                X("cvalues") = C.ToString(Formatting.None)
+                SB.Add(X)
+            Next
+            For Each E In FormTemplate.AccordionControl2.Elements
+                If Not TypeOf E.Tag Is Object() Then Continue For
+                Dim X As JObject = CType(E.Tag(0), JObject).DeepClone
+                Dim C As JObject = JObject.Parse(X("cvalues").ToString)
+                Dim Corpo As New Dictionary(Of String, Object)(CType(E.Tag(4), Dictionary(Of String, Object)))
+                Corpo("BODY") = E.Tag(1)
+                C("scriptbody") = NT.CRIPTA(JsonConvert.SerializeObject(Corpo), "")
                 X("cvalues") = C.ToString(Formatting.None)
                 SB.Add(X)
             Next
@@ -141,14 +144,14 @@ Partial Module MMain
             End If
 
             If TraduzioniExport.Count > 0 Then
-                TrK(Dati, "TWE", TipOggetto.TitoloHome) : TrK(Dati, "DWE", TipOggetto.TitoloHome)
-                TrK(Dati, "TBWE", TipOggetto.TestoBottoneBenvenuto) : TrK(Dati, "TBWE2", TipOggetto.TestoBottoneBenvenuto)
-                For Each B In Lista(Dati, "BOXW") : TrK(B, "T", TipOggetto.Home) : TrK(B, "D", TipOggetto.Home) : Next
+                TrK(Dati, "TWE", TitoloHome) : TrK(Dati, "DWE", TitoloHome)
+                TrK(Dati, "TBWE", TestoBottoneBenvenuto) : TrK(Dati, "TBWE2", TestoBottoneBenvenuto)
+                For Each B In Lista(Dati, "BOXW") : TrK(B, "T", Home) : TrK(B, "D", Home) : Next
                 Try
                     ' LIM is an encrypted JSON object whose keys are the data groups.
                     If Valore(Dati, "LIM") <> "" Then
                         Dim L As JObject = JObject.Parse(NT.DECRIPTA(Dati("LIM").ToString, "")), N As New JObject
-                        For Each Pr In L.Properties : N(TrV(Pr.Name, TipOggetto.DescrizioneGruppoDati)) = Pr.Value : Next
+                        For Each Pr In L.Properties : N(TrV(Pr.Name, DescrizioneGruppoDati)) = Pr.Value : Next
                         If N.ToString <> L.ToString Then Dati("LIM") = NT.CRIPTA(N.ToString(Formatting.None), "")
                     End If
                 Catch ex As Exception
@@ -201,7 +204,7 @@ Partial Module MMain
                 For k = 0 To TB.TextFields.Count - 1
                     Dim Campo As TXTextControl.TextField = TB.TextFields(k)
                     Dim Testo As String = Replace(Replace(Campo.Text, "<", ""), ">", "")
-                    Dim Nuovo As String = TrV(Testo, TipOggetto.EtichettaCampo)
+                    Dim Nuovo As String = TrV(Testo, EtichettaCampo)
                     If Nuovo <> Testo Then Campo.Text = Replace(Campo.Text, Testo, Nuovo) : Cambiato = True
                     Nuovo = TrNC(Campo.Name)
                     If Nuovo <> Campo.Name Then Campo.Name = Nuovo : Cambiato = True
@@ -220,7 +223,7 @@ Partial Module MMain
             Catch ex As Exception
             End Try
         Next
-        For Each S In Lista(W, "stringhesql") : TrK(S, "tablename", TipOggetto.NomeTabella) : Next
+        For Each S In Lista(W, "stringhesql") : TrK(S, "tablename", NomeTabella) : Next
     End Sub
 
     ''' <summary>
@@ -230,7 +233,7 @@ Partial Module MMain
         If TraduzioniExport.Count = 0 OrElse InStr(Nome, "{") = 0 Then Return Nome
         Try
             Dim J As JObject = JObject.Parse(Nome), Prima As String = Valore(J, "NC")
-            TrK(J, "NC", TipOggetto.NomeCampo)
+            TrK(J, "NC", NomeCampo)
             If Valore(J, "NC") <> Prima Then Return J.ToString(Formatting.None)
         Catch ex As Exception
         End Try
@@ -259,7 +262,7 @@ Partial Module MMain
     ''' </summary>
     Private Sub TrA(O As JToken, Chiave As String)
         For Each V In Lista(O, Chiave).OfType(Of JValue).ToList
-            V.Value = TrV(V.ToString, TipOggetto.NomeTabella)
+            V.Value = TrV(V.ToString, NomeTabella)
         Next
     End Sub
 
@@ -274,11 +277,11 @@ Partial Module MMain
             Dim N As String = NT.NPAR(El), Nuovo As String
             If Punto AndAlso InStr(N, ".") > 0 Then
                 Dim D = Split(N, ".")
-                D(0) = TrV(D(0), TipOggetto.NomeTabella)
-                D(1) = TrV(D(1), TipOggetto.NomeCampo)
+                D(0) = TrV(D(0), NomeTabella)
+                D(1) = TrV(D(1), NomeCampo)
                 Nuovo = Join(D, ".")
             Else
-                Nuovo = TrV(N, TipOggetto.NomeCampo)
+                Nuovo = TrV(N, NomeCampo)
             End If
             If Nuovo <> N Then S = Replace(S, El, Replace(El, N, Nuovo))
         Next
@@ -299,48 +302,46 @@ Partial Module MMain
     End Sub
 
     Private Sub TraduciTabella(T As JToken)
-        TrK(T, "lgroup", TipOggetto.DescrizioneGruppoDatiTabelle) : TrK(T, "tablename", TipOggetto.NomeTabella)
-        TrK(T, "newlabel", TipOggetto.EtiTabellaNuovo) : TrK(T, "tablelabel", TipOggetto.EtiTabella)
+        TrK(T, "lgroup", DescrizioneGruppoDatiTabelle) : TrK(T, "tablename", NomeTabella)
+        TrK(T, "newlabel", EtiTabellaNuovo) : TrK(T, "tablelabel", EtiTabella)
         TrJ(T, "expressions", Sub(J)
-                                  For Each E In J.OfType(Of JObject)
-                                      TrK(E, "key", TipOggetto.NomeCampo) : TrR(E, "exp", True)
-                                  Next
-                              End Sub)
+            For Each E In J.OfType(Of JObject) : TrK(E, "key", NomeCampo) : TrR(E, "exp", True) : Next
+        End Sub)
         TrJ(T, "param", Sub(J)
-                            TrK(J, "HELP", TipOggetto.LinkGuida) : TrK(J, "HELPM", TipOggetto.LinkGuidaMobile)
-                            For Each S In Lista(J, "SPLIT")
-                                TrK(S, "DES", TipOggetto.DescrizioneRipartitore) : TrK(S("DAT"), "TAA", TipOggetto.NomeTabella)
-                                For Each A In Lista(S("DAT"), "ABBI") : TrK(A, "FROM", TipOggetto.AbbinamentoRipartitore) : Next
-                            Next
-                            TrA(J, "duplications_tables") : TrA(J, "additionals_tables")
-                            For Each F In Lista(J, "fields_data") : TrK(F, "field", TipOggetto.NomeCampo) : Next
-                            Dim L As JToken = J("list_layout")
-                            TrK(L, "title", TipOggetto.TitoloTabella) : TrK(L, "subtitle", TipOggetto.SottoTitoloTabella)
-                            TrR(L, "title") : TrR(L, "subtitle") : TrR(L, "value")
-                        End Sub)
+            TrK(J, "HELP", LinkGuida) : TrK(J, "HELPM", LinkGuidaMobile)
+            For Each S In Lista(J, "SPLIT")
+                TrK(S, "DES", DescrizioneRipartitore) : TrK(S("DAT"), "TAA", NomeTabella)
+                For Each A In Lista(S("DAT"), "ABBI") : TrK(A, "FROM", AbbinamentoRipartitore) : Next
+            Next
+            TrA(J, "duplications_tables") : TrA(J, "additionals_tables")
+            For Each F In Lista(J, "fields_data") : TrK(F, "field", NomeCampo) : Next
+            Dim L As JToken = J("list_layout")
+            TrK(L, "title", TitoloTabella) : TrK(L, "subtitle", SottoTitoloTabella)
+            TrR(L, "title") : TrR(L, "subtitle") : TrR(L, "value")
+        End Sub)
     End Sub
 
     Private Sub TraduciCampo(F As JToken)
-        TrK(F, "fieldname", TipOggetto.NomeCampo) : TrK(F, "tablename", TipOggetto.NomeTabella) : TrK(F, "panel", TipOggetto.NomiPannelli)
-        TrK(F, "fieldlabel", TipOggetto.EtichettaCampo) : TrK(F, "fieldlabel2", TipOggetto.EtichettaCampoColonna)
-        TrJ(F, "style", Sub(J) TrK(J, "pho", TipOggetto.Placeholder))
+        TrK(F, "fieldname", NomeCampo) : TrK(F, "tablename", NomeTabella) : TrK(F, "panel", NomiPannelli)
+        TrK(F, "fieldlabel", EtichettaCampo) : TrK(F, "fieldlabel2", EtichettaCampoColonna)
+        TrJ(F, "style", Sub(J) TrK(J, "pho", Placeholder))
         TrJ(F, "param", Sub(J)
-                            For Each S In Lista(J, "state") : TrK(S, "statename", TipOggetto.StatoDocumento) : Next
-                            TrK(J, "ntab", TipOggetto.NomeTabella) : TrAbbi(J, "ABBINEW") : TrAbbi(J, "ABBI")
-                            For Each S In Lista(J, "subtab") : TrK(S, "ntab", TipOggetto.NomeTabella) : TrAbbi(S, "ABBI") : Next
-                        End Sub)
+            For Each S In Lista(J, "state") : TrK(S, "statename", StatoDocumento) : Next
+            TrK(J, "ntab", NomeTabella) : TrAbbi(J, "ABBINEW") : TrAbbi(J, "ABBI")
+            For Each S In Lista(J, "subtab") : TrK(S, "ntab", NomeTabella) : TrAbbi(S, "ABBI") : Next
+        End Sub)
     End Sub
 
     Private Sub TrAbbi(O As JToken, Chiave As String)
-        For Each A In Lista(O, Chiave) : TrK(A, "TO", TipOggetto.NomeCampo) : TrR(A, "FROM") : Next
+        For Each A In Lista(O, Chiave) : TrK(A, "TO", NomeCampo) : TrR(A, "FROM") : Next
     End Sub
 
     Private Sub TrWidget(J As JToken)
         For Each W In Lista(J, "WIDGET")
             Dim P As JToken = W("PARAM")
-            For Each S In Lista(P, "SERIES") : TrK(S, "CDATE", TipOggetto.NomeCampo) : TrK(S, "CNUMBER", TipOggetto.NomeCampo) : Next
-            TrK(P, "TABLE", TipOggetto.NomeTabella) : TrK(P, "CTEXT", TipOggetto.TestiDashboard) : TrK(P, "TITLE", TipOggetto.TestiDashboard)
-            TrK(P, "CDATE", TipOggetto.NomeCampo) : TrK(P, "CNUMBER", TipOggetto.NomeCampo)
+            For Each S In Lista(P, "SERIES") : TrK(S, "CDATE", NomeCampo) : TrK(S, "CNUMBER", NomeCampo) : Next
+            TrK(P, "TABLE", NomeTabella) : TrK(P, "CTEXT", TestiDashboard) : TrK(P, "TITLE", TestiDashboard)
+            TrK(P, "CDATE", NomeCampo) : TrK(P, "CNUMBER", NomeCampo)
         Next
     End Sub
 
@@ -350,52 +351,51 @@ Partial Module MMain
     Private Sub TraduciVoce(X As JToken)
         Dim Tabella As String = Valore(X, "tablename")
         TrJ(X, "cvalues", Sub(C)
-                              Select Case Tabella
-                                  Case "so_categories" : TrK(C, "categoryname", TipOggetto.NomeCategoria)
-                                  Case "so_scripts", "so_scriptslua"
-                                      TrK(C, "scriptname", TipOggetto.NomeScript)
-                                      If Left(Valore(C, "tablename"), 2) <> "**" Then TrK(C, "tablename", TipOggetto.NomeTabella)
-                                  Case "so_prints" : TrK(C, "printname", TipOggetto.NomeStampa) : TrK(C, "tablename", TipOggetto.NomeTabella)
-                                  Case "so_schemesmo"
-                                      TrK(C, "schemename", TipOggetto.NomeSchemaMobile, TipOggetto.NomeSchema) : TrK(C, "tablename", TipOggetto.NomeTabella)
-                                      TrJ(C, "schemetable", Sub(J)
-                                                                For Each S In J.OfType(Of JObject)
-                                                                    TrK(S, "PAN", TipOggetto.NomiPannelli) : TrK(S, "NC", TipOggetto.NomeCampo)
-                                                                    TrK(S, "LAB", TipOggetto.EtichettaCampo) : TrK(S, "LAB2", TipOggetto.EtichettaCampoColonna)
-                                                                    TrJ(S, "STYLE", Sub(Y) TrK(Y, "pho", TipOggetto.Placeholder))
-                                                                Next
-                                                            End Sub)
-                                  Case "so_dashboard" : TrJ(C, "param", AddressOf TrWidget)
-                                  Case "so_forms"
-                                      TrK(C, "formlabel", TipOggetto.NomeSezione) : TrK(C, "formgroup", TipOggetto.NomeGruppoSezione)
-                                      TrJ(C, "param", Sub(J)
-                                                          For Each K In {"DGROUP", "DSTART", "DEND", "DOB", "ADAY", "DDES", "LDATE"}
-                                                              If Valore(J, K) <> "uta" Then TrK(J, K, TipOggetto.NomeCampo)
-                                                          Next
-                                                          If TypeOf J("USERS") Is JObject Then
-                                                              For Each U As JProperty In J("USERS").Children : TrWidget(U.Value) : Next
-                                                          End If
-                                                      End Sub)
-                                  Case "so_allocators" : TrK(C, "allocatorname", TipOggetto.NomeRipartitore)
-                                  Case "so_counters" : TrK(C, "counterlabel", TipOggetto.NomeContatore)
-                                  Case "so_archives" : TrK(C, "archivename", TipOggetto.NomeArchivio)
-                                  Case "so_constant" : TrK(C, "constantdescription", TipOggetto.NomeCostante)
-                                  Case "so_schemes" : TrK(C, "schemename", TipOggetto.NomeSchema)
-                                  Case "so_lists"
-                                      TrK(C, "listname", TipOggetto.NomeLista)
-                                      TrJ(C, "listvalue", Sub(J)
-                                                              For Each V In J.OfType(Of JObject) : TrK(V, "v", TipOggetto.Valorelista) : Next
-                                                          End Sub)
-                                  Case "so_reports"
-                                      TrK(C, "reportname", TipOggetto.NomeReport) : TrK(C, "reportgroup", TipOggetto.NomeGruppoReport)
-                                      TrJ(C, "reportbody", Sub(J)
-                                                               For Each K In {"TAB", "STAB", "TABLE"} : TrK(J, K, TipOggetto.NomeTabella) : Next
-                                                               For Each K In {"CSUBT", "CDATE", "CSEARCH", "CCHECK"}.Concat(Enumerable.Range(1, 5).SelectMany(Function(A) {"CTEXT" & A, "CNUM" & A, "CVAL" & A}))
-                                                                   TrK(J, K, TipOggetto.NomeCampo)
-                                                               Next
-                                                           End Sub)
-                              End Select
-                          End Sub)
+            Select Case Tabella
+                Case "so_categories" : TrK(C, "categoryname", NomeCategoria)
+                Case "so_scripts", "so_scriptslua"
+                    TrK(C, "scriptname", NomeScript)
+                    If Left(Valore(C, "tablename"), 2) <> "**" Then TrK(C, "tablename", NomeTabella)
+                Case "so_prints" : TrK(C, "printname", NomeStampa) : TrK(C, "tablename", NomeTabella)
+                Case "so_schemesmo"
+                    TrK(C, "schemename", NomeSchemaMobile, NomeSchema) : TrK(C, "tablename", NomeTabella)
+                    TrJ(C, "schemetable", Sub(J)
+                        For Each S In J.OfType(Of JObject)
+                            TrK(S, "PAN", NomiPannelli) : TrK(S, "NC", NomeCampo) : TrK(S, "LAB", EtichettaCampo) : TrK(S, "LAB2", EtichettaCampoColonna)
+                            TrJ(S, "STYLE", Sub(Y) TrK(Y, "pho", Placeholder))
+                        Next
+                    End Sub)
+                Case "so_dashboard" : TrJ(C, "param", AddressOf TrWidget)
+                Case "so_forms"
+                    TrK(C, "formlabel", NomeSezione) : TrK(C, "formgroup", NomeGruppoSezione)
+                    TrJ(C, "param", Sub(J)
+                        For Each K In {"DGROUP", "DSTART", "DEND", "DOB", "ADAY", "DDES", "LDATE"}
+                            If Valore(J, K) <> "uta" Then TrK(J, K, NomeCampo)
+                        Next
+                        If TypeOf J("USERS") Is JObject Then
+                            For Each U As JProperty In J("USERS").Children : TrWidget(U.Value) : Next
+                        End If
+                    End Sub)
+                Case "so_allocators" : TrK(C, "allocatorname", NomeRipartitore)
+                Case "so_counters" : TrK(C, "counterlabel", NomeContatore)
+                Case "so_archives" : TrK(C, "archivename", NomeArchivio)
+                Case "so_constant" : TrK(C, "constantdescription", NomeCostante)
+                Case "so_schemes" : TrK(C, "schemename", NomeSchema)
+                Case "so_lists"
+                    TrK(C, "listname", NomeLista)
+                    TrJ(C, "listvalue", Sub(J)
+                        For Each V In J.OfType(Of JObject) : TrK(V, "v", Valorelista) : Next
+                    End Sub)
+                Case "so_reports"
+                    TrK(C, "reportname", NomeReport) : TrK(C, "reportgroup", NomeGruppoReport)
+                    TrJ(C, "reportbody", Sub(J)
+                        For Each K In {"TAB", "STAB", "TABLE"} : TrK(J, K, NomeTabella) : Next
+                        For Each K In {"CSUBT", "CDATE", "CSEARCH", "CCHECK"}.Concat(Enumerable.Range(1, 5).SelectMany(Function(A) {"CTEXT" & A, "CNUM" & A, "CVAL" & A}))
+                            TrK(J, K, NomeCampo)
+                        Next
+                    End Sub)
+            End Select
+        End Sub)
     End Sub
 
 End Module

@@ -33,13 +33,10 @@ Namespace Global.DevExpress.XtraBars.Navigation
     Public Class AccordionControlElement
         Private _text As String = ""
         Private _enabled As Boolean = True
-        Private _visible As Boolean = True
         Private _expanded As Boolean
         Private _style As ElementStyle = ElementStyle.Group
         Friend Controllo As AccordionControl
-        Public Property Name As String = ""
         Public Property Tag As Object
-        Public Property Hint As String = ""
         Public ReadOnly Property Appearance As New StateAppearances
         Public ReadOnly Property Elements As AccordionControlElementCollection
 
@@ -65,14 +62,6 @@ Namespace Global.DevExpress.XtraBars.Navigation
             End Get
             Set(value As Boolean)
                 _enabled = value : Aggiorna()
-            End Set
-        End Property
-        Public Property Visible As Boolean
-            Get
-                Return _visible
-            End Get
-            Set(value As Boolean)
-                _visible = value : Aggiorna()
             End Set
         End Property
         Public Property Expanded As Boolean
@@ -140,9 +129,6 @@ Namespace Global.DevExpress.XtraBars.Navigation
         Public Sub Add(element As AccordionControlElement)
             _lista.Add(element) : element.Collega(Controllo) : element.Aggiorna()
         End Sub
-        Public Sub AddRange(elements As AccordionControlElement())
-            For Each e In elements : Add(e) : Next
-        End Sub
         Public Sub Remove(element As AccordionControlElement)
             Dim c = Controllo
             _lista.Remove(element) : element.Collega(Nothing)
@@ -154,9 +140,6 @@ Namespace Global.DevExpress.XtraBars.Navigation
         Public Sub Clear()
             For Each e In _lista.ToArray() : Remove(e) : Next
         End Sub
-        Public Function Contains(element As AccordionControlElement) As Boolean
-            Return _lista.Contains(element)
-        End Function
         Public Function GetEnumerator() As IEnumerator(Of AccordionControlElement) Implements IEnumerable(Of AccordionControlElement).GetEnumerator
             Return _lista.GetEnumerator()
         End Function
@@ -205,7 +188,6 @@ Namespace Global.DevExpress.XtraBars.Navigation
         Private Sub Disponi(lista As AccordionControlElementCollection, rientro As Integer, ByRef y As Integer)
             Dim w = ClientSize.Width
             For Each e In lista
-                If Not e.Visible Then Continue For
                 Dim h = TextRenderer.MeasureText(Testo(e) & " ", e.Appearance.Normal.Font, New Size(Math.Max(w - rientro - 16, 10), 0), TextFormatFlags.WordBreak Or TextFormatFlags.NoPrefix).Height + 12
                 _righe.Add(New KeyValuePair(Of AccordionControlElement, Rectangle)(e, New Rectangle(rientro, y, w - rientro, h)))
                 y += h

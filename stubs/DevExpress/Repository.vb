@@ -117,6 +117,10 @@ Namespace Global.DevExpress.XtraEditors.Repository
                 Return GetType(GridComboEditor)
             End Get
         End Property
+        ' Mono's text box cell would put its own text box in place of the combo, so its setup is skipped there.
+        Public Overrides Sub InitializeEditingControl(rowIndex As Integer, initialFormattedValue As Object, style As DataGridViewCellStyle)
+            If Type.GetType("Mono.Runtime") Is Nothing Then MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, style)
+        End Sub
     End Class
 
     Friend Class GridComboEditor

@@ -14,8 +14,6 @@ Namespace Global.DevExpress.Utils
         Public Property UseForeColor As Boolean
         Public Property UseBackColor As Boolean
         Public Property UseTextOptions As Boolean
-        Public Property UseBorderColor As Boolean
-        Public Property UseImage As Boolean
     End Class
 
     Public Class TextOptions
@@ -28,8 +26,6 @@ Namespace Global.DevExpress.Utils
         Private _fore, _back As Color
         Public ReadOnly Property Options As New AppearanceOptions
         Public ReadOnly Property TextOptions As New TextOptions
-        Public Property BackColor2 As Color
-        Public Property BorderColor As Color
 
         Public Property Font As Font
             Get
@@ -68,16 +64,12 @@ Namespace Global.DevExpress.Utils
         Public ReadOnly Property Normal As New AppearanceObject
         Public ReadOnly Property Hovered As New AppearanceObject
         Public ReadOnly Property Pressed As New AppearanceObject
-        Public ReadOnly Property Disabled As New AppearanceObject
     End Class
 
-    ''' <summary>Tab header appearances (XtraTabControl, TabbedView).</summary>
+    ''' <summary>Tab header appearances (TabbedView).</summary>
     Public Class PageAppearance
         Public ReadOnly Property Header As New AppearanceObject
         Public ReadOnly Property HeaderActive As New AppearanceObject
-        Public ReadOnly Property HeaderHotTracked As New AppearanceObject
-        Public ReadOnly Property HeaderDisabled As New AppearanceObject
-        Public ReadOnly Property PageClient As New AppearanceObject
     End Class
 
     Public Class KeyShortcut
@@ -89,7 +81,6 @@ Namespace Global.DevExpress.Utils
 
     Public Class DXMouseEventArgs
         Inherits MouseEventArgs
-        Public Property Handled As Boolean
         Public Sub New(buttons As MouseButtons, clicks As Integer, x As Integer, y As Integer, delta As Integer)
             MyBase.New(buttons, clicks, x, y, delta)
         End Sub

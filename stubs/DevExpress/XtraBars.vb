@@ -36,19 +36,15 @@ Namespace Global.DevExpress.XtraBars
     <Flags>
     Public Enum BarLinkUserDefines
         None = 0
-        Caption = 1
-        Glyph = 2
         PaintStyle = 4
         Width = 8
-        KeyTip = 16
     End Enum
 
     Public Class ItemClickEventArgs
         Inherits EventArgs
         Public ReadOnly Property Item As BarItem
-        Public ReadOnly Property Link As Object
-        Public Sub New(item As BarItem, link As Object)
-            Me.Item = item : Me.Link = link
+        Public Sub New(item As BarItem, Optional link As Object = Nothing)
+            Me.Item = item
         End Sub
     End Class
 
@@ -59,20 +55,18 @@ Namespace Global.DevExpress.XtraBars
         Public Property Item As BarItem
         Public Property BeginGroup As Boolean
         Public Property Visible As Boolean = True
-        Public Property UserCaption As String = ""
         Public Property UserWidth As Integer
-        Public Property PaintStyle As BarItemPaintStyle
 
         Public Sub New(item As BarItem, Optional beginGroup As Boolean = False)
             Me.Item = item : Me.BeginGroup = beginGroup
         End Sub
         Public Sub New(userDefine As BarLinkUserDefines, item As BarItem, paintStyle As BarItemPaintStyle)
-            Me.Item = item : Me.PaintStyle = paintStyle
+            Me.Item = item
         End Sub
         Public Sub New(userDefine As BarLinkUserDefines, item As BarItem, userCaption As String, beginGroup As Boolean, visible As Boolean,
                        mostRecentlyUsed As Boolean, userWidth As Integer, Optional userGlyph As Image = Nothing,
                        Optional paintStyle As BarItemPaintStyle = BarItemPaintStyle.Standard, Optional keyTip As String = "", Optional dropDownKeyTip As String = "")
-            Me.Item = item : Me.UserCaption = userCaption : Me.BeginGroup = beginGroup : Me.Visible = visible : Me.UserWidth = userWidth : Me.PaintStyle = paintStyle
+            Me.Item = item : Me.BeginGroup = beginGroup : Me.Visible = visible : Me.UserWidth = userWidth
         End Sub
 
         ''' <summary>Adds the tool strip items of this link to a strip or a drop-down.</summary>
@@ -93,12 +87,10 @@ Namespace Global.DevExpress.XtraBars
         Private _glyph, _largeGlyph As Image
         Private _enabled As Boolean = True
         Private _visibility As BarItemVisibility
-        Private _hint As String = ""
         Friend ReadOnly Voci As New List(Of ToolStripItem)
         Public Property Id As Integer
         Public Property Name As String = ""
         Public Property Tag As Object
-        Public Property PaintStyle As BarItemPaintStyle
         Public Property Manager As BarManager
         Public ReadOnly Property ItemAppearance As New StateAppearances
         Public Event ItemClick As ItemClickEventHandler
@@ -143,14 +135,6 @@ Namespace Global.DevExpress.XtraBars
                 _visibility = value : Aggiorna()
             End Set
         End Property
-        Public Property Hint As String
-            Get
-                Return _hint
-            End Get
-            Set(value As String)
-                _hint = value : Aggiorna()
-            End Set
-        End Property
 
         ''' <summary>Raises ItemClick on the item, then on its BarManager.</summary>
         Public Sub PerformClick()
@@ -181,7 +165,6 @@ Namespace Global.DevExpress.XtraBars
             v.Text = _caption
             v.Image = If(_glyph, _largeGlyph)
             v.DisplayStyle = ToolStripItemDisplayStyle.ImageAndText
-            If _hint <> "" Then v.ToolTipText = _hint
         End Sub
 
         ''' <summary>Takes the item's tool strip items out of every bar and menu.</summary>
@@ -200,7 +183,6 @@ Namespace Global.DevExpress.XtraBars
 
     Public Class BarStaticItem
         Inherits BarItem
-        Public Property TextAlignment As StringAlignment
 
         Friend Overrides Sub AggiungiVoci(voci As ToolStripItemCollection, inMenu As Boolean, menuPrincipale As Boolean, larghezza As Integer)
             Dim v As New ToolStripLabel
@@ -235,8 +217,6 @@ Namespace Global.DevExpress.XtraBars
         Private _valore As Object
         Private _aggiornando As Boolean
         Public Property Edit As RepositoryItem
-        Public Property EditWidth As Integer = 100
-        Public Event EditValueChanged As EventHandler
 
         Public Property EditValue As Object
             Get
@@ -254,7 +234,6 @@ Namespace Global.DevExpress.XtraBars
                     End If
                 Next
                 _aggiornando = False
-                RaiseEvent EditValueChanged(Me, EventArgs.Empty)
             End Set
         End Property
 
@@ -272,17 +251,14 @@ Namespace Global.DevExpress.XtraBars
                 AddHandler t.TextChanged, Sub() If Not _aggiornando Then EditValue = t.Text
                 c = t
             End If
-            c.Width = If(larghezza > 0, larghezza, EditWidth)
+            c.Width = If(larghezza > 0, larghezza, 100)
             Dim h As New ToolStripControlHost(c)
             Registra(h) : voci.Add(h)
         End Sub
     End Class
 
     Public Class BarOptions
-        Public Property AllowQuickCustomization As Boolean = True
         Public Property DrawBorder As Boolean = True
-        Public Property DrawDragBorder As Boolean = True
-        Public Property DrawSizeGrip As Boolean
         Public Property MinHeight As Integer
         Public Property MultiLine As Boolean
         Public Property UseWholeRow As Boolean
@@ -297,8 +273,6 @@ Namespace Global.DevExpress.XtraBars
         Public Property DockCol As Integer
         Public Property DockRow As Integer
         Public Property DockStyle As BarDockStyle = BarDockStyle.Top
-        Public Property FloatLocation As Point
-        Public Property Offset As Integer
         Public Property StandaloneBarDockControl As StandaloneBarDockControl
         Public Property Manager As BarManager
         Public ReadOnly Property OptionsBar As New BarOptions
@@ -329,12 +303,10 @@ Namespace Global.DevExpress.XtraBars
 
     Public Class BarDockControl
         Inherits Panel
-        Public Property Manager As BarManager
     End Class
 
     Public Class StandaloneBarDockControl
         Inherits BarDockControl
-        Public Property IsVertical As Boolean
     End Class
 
     Public Class BarAppearances
@@ -422,10 +394,7 @@ Namespace Global.DevExpress.XtraBars
         Public ReadOnly Property RepositoryItems As New List(Of RepositoryItem)
         Public Property Controller As BarAndDockingController
         Public Property MainMenu As Bar
-        Public Property StatusBar As Bar
         Public Property MaxItemId As Integer
-        Public Property AllowCustomization As Boolean = True
-        Public Property AllowQuickCustomization As Boolean = True
         Public Event ItemClick As ItemClickEventHandler
 
         Public Sub New()
@@ -467,7 +436,7 @@ Namespace Global.DevExpress.XtraBars
                     Dim lato = If(b.DockStyle = BarDockStyle.Bottom, DockStyle.Bottom, If(b.DockStyle = BarDockStyle.Left, DockStyle.Left, If(b.DockStyle = BarDockStyle.Right, DockStyle.Right, DockStyle.Top)))
                     c = DockControls.FirstOrDefault(Function(d) TypeOf d IsNot StandaloneBarDockControl AndAlso d.Dock = lato)
                     If c Is Nothing Then
-                        c = New BarDockControl With {.Dock = lato, .Manager = Me}
+                        c = New BarDockControl With {.Dock = lato}
                         DockControls.Add(CType(c, BarDockControl))
                         _form.Controls.Add(c)
                     End If
@@ -500,13 +469,6 @@ Namespace Global.DevExpress.XtraBars
         End Sub
         Public Sub AddItems(items As BarItem())
             For Each i In items : AddItem(i) : Next
-        End Sub
-        Public Sub ClearLinks()
-            For Each v In Menu.Items.Cast(Of ToolStripItem)().ToArray()
-                Dim i = TryCast(v.Tag, BarItem)
-                If i IsNot Nothing Then i.Voci.Remove(v)
-                Menu.Items.Remove(v) : v.Dispose()
-            Next
         End Sub
         Public Sub ShowPopup(p As Point)
             Menu.Show(p)

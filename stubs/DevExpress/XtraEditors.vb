@@ -10,19 +10,8 @@ Namespace Global.DevExpress.XtraEditors.Controls
 
     Public Enum ButtonPredefines
         Glyph
-        Close
-        Right
-        Left
-        Up
-        Down
         Ellipsis
         Combo
-        OK
-        Plus
-        Minus
-        Delete
-        Search
-        Clear
         DropDown
     End Enum
 
@@ -36,7 +25,6 @@ Namespace Global.DevExpress.XtraEditors.Controls
         Inactive
         Checked
         Unchecked
-        Grayed
     End Enum
 
     Public Class EditorButton
@@ -46,11 +34,7 @@ Namespace Global.DevExpress.XtraEditors.Controls
         Public Property Enabled As Boolean
         Public Property Visible As Boolean
         Public Property IsLeft As Boolean
-        Public Property ImageLocation As ImageLocation
         Public Property Image As Image
-        Public Property Shortcut As KeyShortcut
-        Public Property Appearance As AppearanceObject
-        Public Property ToolTip As String
         Public Property Tag As Object
 
         Public Sub New(Optional kind As ButtonPredefines = ButtonPredefines.Ellipsis, Optional caption As String = "", Optional width As Integer = -1,
@@ -61,7 +45,7 @@ Namespace Global.DevExpress.XtraEditors.Controls
                        Optional appearanceDisabled As AppearanceObject = Nothing, Optional toolTip As String = "", Optional tag As Object = Nothing,
                        Optional superTip As Object = Nothing, Optional enableImageTransparency As Boolean = False)
             Me.Kind = kind : Me.Caption = caption : Me.Width = width : Me.Enabled = enabled : Me.Visible = visible : Me.IsLeft = isLeft
-            Me.ImageLocation = imageLocation : Me.Image = image : Me.Shortcut = shortcut : Me.Appearance = appearance : Me.ToolTip = toolTip : Me.Tag = tag
+            Me.Image = image : Me.Tag = tag
         End Sub
     End Class
 
@@ -100,15 +84,7 @@ Namespace Global.DevExpress.XtraEditors
 
     Public Enum ImageLocation
         [Default]
-        TopCenter
-        TopLeft
-        TopRight
         MiddleCenter
-        MiddleLeft
-        MiddleRight
-        BottomCenter
-        BottomLeft
-        BottomRight
     End Enum
 
     Public Class XtraForm
@@ -126,8 +102,6 @@ Namespace Global.DevExpress.XtraEditors
         Friend Event Cambiato()
         Public ReadOnly Property Appearance As New AppearanceObject
         Public ReadOnly Property Buttons As New EditorButtonCollection
-        Public Property AutoHeight As Boolean = True
-        Public Property NullStyle As StyleIndeterminate
         ''' <summary>The item list of a ComboBoxEdit (its combo box's own list); Nothing for other editors.</summary>
         Public Property Items As ComboBox.ObjectCollection
 
@@ -161,6 +135,7 @@ Namespace Global.DevExpress.XtraEditors
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
         End Sub
         Public Sub EndInit() Implements ISupportInitialize.EndInit
+            RaiseEvent Cambiato()
         End Sub
     End Class
 
@@ -169,7 +144,6 @@ Namespace Global.DevExpress.XtraEditors
         Inherits UserControl
         Protected WithEvents Testo As New TextBox
         Public ReadOnly Property Properties As New EditorProperties
-        Public ReadOnly Property LookAndFeel As New UserLookAndFeel
         Public Event EditValueChanged As EventHandler
 
         Public Sub New()
@@ -182,6 +156,7 @@ Namespace Global.DevExpress.XtraEditors
         Protected Overridable Sub ApplicaProprieta()
             Testo.ReadOnly = Properties.ReadOnly OrElse Properties.TextEditStyle = TextEditStyles.DisableTextEditor
             Testo.Visible = Properties.TextEditStyle <> TextEditStyles.HideTextEditor
+            If Properties.Appearance.Options.UseFont Then Testo.Font = Properties.Appearance.Font
         End Sub
 
         <Browsable(True)>
@@ -209,12 +184,6 @@ Namespace Global.DevExpress.XtraEditors
         End Sub
         Private Sub Testo_KeyDown(sender As Object, e As KeyEventArgs) Handles Testo.KeyDown
             OnKeyDown(e)
-        End Sub
-        Private Sub Testo_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Testo.KeyPress
-            OnKeyPress(e)
-        End Sub
-        Private Sub Testo_KeyUp(sender As Object, e As KeyEventArgs) Handles Testo.KeyUp
-            OnKeyUp(e)
         End Sub
     End Class
 
@@ -273,7 +242,6 @@ Namespace Global.DevExpress.XtraEditors
     Public Class ComboBoxEdit
         Inherits ComboBox
         Public ReadOnly Property Properties As New EditorProperties
-        Public ReadOnly Property LookAndFeel As New UserLookAndFeel
         Public Event EditValueChanged As EventHandler
 
         Public Sub New()
@@ -304,7 +272,6 @@ Namespace Global.DevExpress.XtraEditors
     Public Class CheckEdit
         Inherits CheckBox
         Public ReadOnly Property Properties As New EditorProperties
-        Public ReadOnly Property LookAndFeel As New UserLookAndFeel
 
         Public Sub New()
             AddHandler Properties.Cambiato, Sub()
@@ -312,62 +279,34 @@ Namespace Global.DevExpress.XtraEditors
                                                  AutoCheck = Not Properties.ReadOnly
                                              End Sub
         End Sub
-
-        Public Property EditValue As Object
-            Get
-                Return Checked
-            End Get
-            Set(value As Object)
-                Checked = If(value Is Nothing OrElse IsDBNull(value), False, CBool(value))
-            End Set
-        End Property
     End Class
 
     Public Class SimpleButton
         Inherits Button
         Public ReadOnly Property LookAndFeel As New UserLookAndFeel
-        Public ReadOnly Property Appearance As New AppearanceObject
     End Class
 
     Public Class ListBoxControl
         Inherits ListBox
         Implements ISupportInitialize
-        Public ReadOnly Property LookAndFeel As New UserLookAndFeel
         Public ReadOnly Property Appearance As New AppearanceObject
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
         End Sub
         Public Sub EndInit() Implements ISupportInitialize.EndInit
+            If Appearance.Options.UseFont Then Font = Appearance.Font
         End Sub
     End Class
 
-    ''' <summary>Panel with a caption (Text).</summary>
     Public Class GroupControl
         Inherits GroupBox
-        Implements ISupportInitialize
-        Public ReadOnly Property LookAndFeel As New UserLookAndFeel
-        Public ReadOnly Property Appearance As New AppearanceObject
-        Public ReadOnly Property AppearanceCaption As New AppearanceObject
-        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
-        End Sub
-        Public Sub EndInit() Implements ISupportInitialize.EndInit
-        End Sub
     End Class
 
     Public Class PanelControl
         Inherits Panel
-        Implements ISupportInitialize
-        Public ReadOnly Property LookAndFeel As New UserLookAndFeel
-        Public ReadOnly Property Appearance As New AppearanceObject
-        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
-        End Sub
-        Public Sub EndInit() Implements ISupportInitialize.EndInit
-        End Sub
     End Class
 
     Public Class XtraScrollableControl
         Inherits Panel
-        Public ReadOnly Property LookAndFeel As New UserLookAndFeel
-        Public ReadOnly Property Appearance As New AppearanceObject
         Public Sub New()
             AutoScroll = True
         End Sub

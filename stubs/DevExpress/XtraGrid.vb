@@ -504,7 +504,7 @@ Namespace Global.DevExpress.XtraGrid.Views.Grid
         ' --- grid events ---
 
         Private Sub Grid_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs)
-            If e.RowIndex < 0 OrElse e.ColumnIndex < 0 Then Return
+            If e.RowIndex < 0 OrElse e.ColumnIndex < 0 OrElse e.RowIndex >= RowCount Then Return
             Dim col = CType(G.Columns(e.ColumnIndex).Tag, GridColumn)
             If TypeOf G.Columns(e.ColumnIndex) Is DataGridViewImageColumn Then
                 Dim b = TryCast(e.Value, Byte())

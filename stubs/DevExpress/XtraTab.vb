@@ -1,8 +1,6 @@
 ' Stand-in for DevExpress XtraTab: XtraTabControl on TabControl. TabPages is the full list of pages; a page with
 ' PageVisible = False is taken out of the TabControl and comes back at its own place when shown again.
 Imports System.ComponentModel
-Imports DevExpress.LookAndFeel
-Imports DevExpress.Utils
 
 Namespace Global.DevExpress.XtraTab
 
@@ -65,18 +63,12 @@ Namespace Global.DevExpress.XtraTab
         Public Sub Insert(index As Integer, page As XtraTabPage)
             page.Controllo = _c : Pagine.Insert(index, page) : _c.Sincronizza()
         End Sub
-        Public Sub Remove(page As XtraTabPage)
-            Pagine.Remove(page) : page.Controllo = Nothing : _c.Sincronizza()
-        End Sub
         Public Sub Clear()
             For Each p In Pagine : p.Controllo = Nothing : Next
             Pagine.Clear() : _c.Sincronizza()
         End Sub
         Public Function IndexOf(page As XtraTabPage) As Integer
             Return Pagine.IndexOf(page)
-        End Function
-        Public Function Contains(page As XtraTabPage) As Boolean
-            Return Pagine.Contains(page)
         End Function
         Public Function GetEnumerator() As IEnumerator(Of XtraTabPage) Implements IEnumerable(Of XtraTabPage).GetEnumerator
             Return Pagine.GetEnumerator()
@@ -90,8 +82,6 @@ Namespace Global.DevExpress.XtraTab
         Inherits TabControl
         Implements ISupportInitialize
         Private _attesa As XtraTabPage
-        Public ReadOnly Property LookAndFeel As New UserLookAndFeel
-        Public ReadOnly Property AppearancePage As New PageAppearance
         Public Shadows ReadOnly Property TabPages As XtraTabPageCollection
 
         Public Sub New()

@@ -292,6 +292,8 @@ Namespace Global.System.Data.OleDb
         Public Overrides Function GetSchemaTable() As DataTable
             Dim S As DataTable = R.GetSchemaTable()
             For Each Riga As DataRow In S.Rows : Riga("DataType") = Tipi(CInt(Riga("ColumnOrdinal"))) : Next
+            ' Without BaseTableName System.Data's Fill leaves DataTable.TableName as it was, as with Jet.
+            S.Columns.Remove("BaseTableName")
             Return S
         End Function
         Public Overrides Function Read() As Boolean
@@ -406,8 +408,8 @@ Namespace Global.System.Data.OleDb
         End Function
     End Class
 
-    ' Fill works through System.Data's own DataAdapter on the reader above, so columns, keys (AddWithKey) and
-    ' the DataTable's name come out as System.Data makes them from the reader's schema.
+    ' Fill works through System.Data's own DataAdapter on the reader above, so columns and keys (AddWithKey)
+    ' come out as System.Data makes them from the reader's schema; the DataTable keeps its own name.
     Public Class OleDbDataAdapter
         Inherits DataAdapter
         Public Property SelectCommand As OleDbCommand

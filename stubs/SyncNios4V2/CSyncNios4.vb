@@ -39,6 +39,7 @@ Namespace Global.SyncNios4V2
         Friend Shared Function Leggi(C As OleDbConnection, SQL As String) As DataTable
             Dim T As New DataTable
             Dim A As New OleDbDataAdapter(New OleDbCommand(SQL, C))
+            A.MissingSchemaAction = MissingSchemaAction.AddWithKey
             A.Fill(T)
             Return T
         End Function
@@ -76,7 +77,8 @@ Namespace Global.SyncNios4V2
                     If Not TS.Contains(T, StringComparer.OrdinalIgnoreCase) Then Continue For
                     Dim Q As String = "SELECT * FROM [" & T & "] WHERE tid>" & CDB.Num(tid)
                     Dim L = CDB.Leggi(CN, Q), S = CDB.Leggi(SV, Q)
-                    Dim Colonne = (From c As DataColumn In L.Columns Where S.Columns.Contains(c.ColumnName) Select c.ColumnName).ToList
+                    ' Auto-numbered keys (languages.id) belong to each database: they are not exchanged.
+                    Dim Colonne = (From c As DataColumn In L.Columns Where S.Columns.Contains(c.ColumnName) AndAlso Not L.PrimaryKey.Concat(S.PrimaryKey).Any(Function(k) LCase(k.ColumnName) = LCase(c.ColumnName) AndAlso LCase(k.ColumnName) <> "gguid") Select c.ColumnName).ToList
                     Nuovo = Math.Max(Nuovo, Applica(L, SV, T, Colonne))
                     Nuovo = Math.Max(Nuovo, Applica(S, CN, T, Colonne))
                 Next

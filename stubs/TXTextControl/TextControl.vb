@@ -240,16 +240,16 @@ Namespace Global.TXTextControl
         End Sub
 
         Public Sub Load(Dati As Byte(), Tipo As BinaryStreamType)
-            If Dati.Length >= 8 AndAlso Encoding.ASCII.GetString(Dati, 0, 8) = Firma Then
+            If Tipo <> BinaryStreamType.MSWord AndAlso Dati.Length >= 8 AndAlso Encoding.ASCII.GetString(Dati, 0, 8) = Firma Then
                 Carica(Dati)
-            ElseIf Dati.Length >= 5 AndAlso Encoding.ASCII.GetString(Dati, 0, 5) = "{\rtf" Then
+            ElseIf Tipo = BinaryStreamType.MSWord AndAlso Dati.Length >= 5 AndAlso Encoding.ASCII.GetString(Dati, 0, 5) = "{\rtf" Then
                 ResetContents()
                 _Blocca = True
                 Rtf = Encoding.GetEncoding(28591).GetString(Dati)
                 _Blocca = False
                 _Prec = MyBase.Text
             Else
-                Throw New FormatException("The document is not in a format this editor reads (internal format written here, or RTF).")
+                Throw New FormatException("The document is not in the " & Tipo.ToString & " format.")
             End If
         End Sub
 

@@ -1,7 +1,6 @@
 ' Stand-in for the program's update server (CNT.ControllaEScaricaAggiornamento): on 127.0.0.1 it answers
 ' GET .../?ext=zip with the JSON list [{"name":"..."}] of the folder's *.zip files and GET .../NAME with that file.
 ' Usage: mono UpdateServer.exe FOLDER [PORT]   (port 8642 by default)
-#If UPDATESERVER Then
 Imports System.IO
 Imports System.Net
 
@@ -31,4 +30,3 @@ Module Program
         Loop
     End Sub
 End Module
-#End If
