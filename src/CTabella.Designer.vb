@@ -41,8 +41,6 @@ Partial Class CTabella
         '
         Me.GridView9.Appearance.HeaderPanel.Font = New System.Drawing.Font("Calibri", 12.0!, System.Drawing.FontStyle.Bold)
         Me.GridView9.Appearance.HeaderPanel.Options.UseFont = True
-        Me.GridView9.Appearance.Row.Font = New System.Drawing.Font("Calibri", 12.0!)
-        Me.GridView9.Appearance.Row.Options.UseFont = True
         Me.GridView9.GridControl = Me.GridControl9
         Me.GridView9.Name = "GridView9"
         Me.GridView9.OptionsBehavior.Editable = False

@@ -29,12 +29,11 @@ Friend Class CTabella
     End Sub
 
     ''' <summary>
-    ''' Shows the collected rows, one read-only column per value name, each as wide as its content.
+    ''' Shows the collected rows, one read-only column per value name.
     ''' </summary>
     Public Sub Aggiorna()
         GridControl9.DataSource = Dati
         GridView9.PopulateColumns()
-        GridView9.BestFitColumns()
     End Sub
 
 End Class

@@ -58,7 +58,7 @@ Partial Friend Class FTemplate
             Next
             CaricaRighe()
             ' Template is replaced only once every removal and the reload have succeeded.
-            Template = jsonDz
+            _Template = jsonDz
             Me.XtraTabControl1.SelectedTabPage = XtraTabPage5
         Catch ex As Exception
             FM.VisualizzaErrore(ex.Message)
@@ -94,7 +94,7 @@ Partial Friend Class FTemplate
                 End If
             Next
             CaricaRighe()
-            Template = jsonDz
+            _Template = jsonDz
             Me.XtraTabControl1.SelectedTabPage = XtraTabPage5
         Catch ex As Exception
             FM.VisualizzaErrore(ex.Message)
@@ -133,7 +133,7 @@ Partial Friend Class FTemplate
                 End If
             Next
             CaricaRighe()
-            Template = jsonDz
+            _Template = jsonDz
             Me.XtraTabControl1.SelectedTabPage = XtraTabPage5
         Catch ex As Exception
             FM.VisualizzaErrore(ex.Message)

@@ -13,11 +13,11 @@ Partial Module MMain
     ''' <summary>
     ''' Builds the package the window holds now; the mirror of CaricaPacchetto(FormTemplate, Template).
     ''' It works on a copy of FormTemplate.Template, so a second export starts again from the package
-    ''' as loaded. Prints and Lua scripts go back into sync_box from the accordion elements' Tag, the
-    ''' header values from the data page, conditions and actions from their grids, permissions from
-    ''' the permissions grid and categories from Permessi; with a language, the translated terms
-    ''' replace the terms at the places the loading read them from. On an error it sets Errore and
-    ''' returns Nothing.
+    ''' as loaded. Prints (each block with its HTML form under "html") and Lua scripts go back into
+    ''' sync_box from the accordion elements' Tag, the header values from the data page, conditions
+    ''' and actions from their grids, permissions from the permissions grid and categories from
+    ''' Permessi; with a language, the translated terms replace the terms at the places the loading
+    ''' read them from. On an error it sets Errore and returns Nothing.
     ''' </summary>
     Public Function CreaPacchetto(FormTemplate As FTemplate, IdTemplate As Integer, Lingua As String) As Dictionary(Of String, Object)
         Try
