@@ -292,7 +292,7 @@ Class FMain
                             'Facciamo l'INSERT
                             Dim gguidT As String = Guid.NewGuid.ToString
                             If Sincro.DB.SetSQL("INSERT INTO translations (id,word,[language],[translation],GGUID,TID) VALUES(0,'" & NT.CONVAP(dr("termine")) & "','" & NT.CONVAP(Lingua) & "','" & NT.CONVAP(dr("traduzione")) & "','" & gguidT & "'," & NT.NTID.ToString & ")", CN, False) = False Then
-                                VisualizzaErrore(Errore.MessaggioErrore)
+                                VisualizzaErrore(Sincro.DB.ErrorN.ErrorMessage)
                                 Exit Sub
                             End If
                             ' The new gguid is stored in the row, so saving it again runs an
@@ -345,7 +345,7 @@ Class FMain
 
 
             If Sincro.DB.SetSQL("INSERT INTO languages([language]) VALUES ('" & NT.CONVAP(nl) & "')", Nothing, False) = False Then
-                FM.VisualizzaErrore(Errore.MessaggioErrore)
+                FM.VisualizzaErrore(Sincro.DB.ErrorN.ErrorMessage)
                 Exit Sub
             End If
 

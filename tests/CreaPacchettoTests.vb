@@ -49,7 +49,7 @@ Public Class CreaPacchettoTests
         End Using
     End Sub
 
-    Private Shared Function Apri(Percorso As String) As FTemplate
+    Friend Shared Function Apri(Percorso As String) As FTemplate
         Risposte.Enqueue(Percorso)
         UI(Sub() MMain.FM.BarButtonItem1.PerformClick())
         Return UI(Function() MMain.FM.ListaForm.Last)

@@ -601,6 +601,7 @@ Namespace Global.DevExpress.XtraGrid.Views.Grid
         Private Sub Grid_DataError(sender As Object, e As DataGridViewDataErrorEventArgs)
             e.ThrowException = False
             If (e.Context And DataGridViewDataErrorContexts.Commit) <> 0 AndAlso e.Exception IsNot Nothing Then
+Console.WriteLine("DATAERROR " & e.Exception.ToString)
                 MessageBox.Show(e.Exception.Message, "Invalid value", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             End If
         End Sub
