@@ -358,16 +358,21 @@ Class FFusioneDB
         ' Every target column except gguid is written from the source row. If the source lacks any
         ' target column, Riga.Item throws and the whole merge stops in Procedi's catch.
         Dim sql As String = "UPDATE " & Tabella.TableName & " SET "
+        Dim cmd As New OleDbCommand("", CNB)
         For Each colonna As DataColumn In Tabella.Columns
-            If LCase(colonna.ColumnName) <> "gguid" Then
+            If LCase(colonna.ColumnName) <> "gguid" And colonna.DataType Is GetType(Byte()) Then
+                ' A blob has no SQL literal: it goes as a parameter, bound by position.
+                sql += colonna.ColumnName & "=?,"
+                cmd.Parameters.AddWithValue("?", Riga.Item(colonna.ColumnName))
+            ElseIf LCase(colonna.ColumnName) <> "gguid" Then
                 sql += colonna.ColumnName & "=" & MMain.NT.PreparaCampoXSQL(colonna, Riga.Item(colonna.ColumnName)) & ","
             End If
 
         Next
 
         'loop finito
-        sql = Mid(sql, 1, Len(sql) - 1) & " WHERE gguid='" & Replace(Riga.Item("gguid").ToString, "'", "''") & "'"
-        MMain.NT.EseguiSQL(sql, CNB)
+        cmd.CommandText = Mid(sql, 1, Len(sql) - 1) & " WHERE gguid='" & Replace(Riga.Item("gguid").ToString, "'", "''") & "'"
+        cmd.ExecuteNonQuery()
 
     End Sub
 

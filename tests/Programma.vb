@@ -20,7 +20,7 @@ Public Module Programma
     Public Sub Avvia()
         If avviato Then Exit Sub
         avviato = True
-        Cartella = AppDomain.CurrentDomain.BaseDirectory
+        Cartella = Path.GetDirectoryName(GetType(Programma).Assembly.Location)
         Dim d = Path.Combine(Cartella, "data")
         For Each f In {"data.mdb", "DUMMY.mdb", "tiddata.txt"}
             If File.Exists(Path.Combine(d, f)) Then File.Delete(Path.Combine(d, f))

@@ -98,7 +98,9 @@ Namespace Global.DevExpress.XtraEditors.Repository
     Public Class RepositoryItemPictureEdit
         Inherits RepositoryItem
         Friend Overrides Function CreateColumn() As DataGridViewColumn
-            Return New DataGridViewImageColumn With {.ImageLayout = DataGridViewImageCellLayout.Zoom, .SortMode = DataGridViewColumnSortMode.NotSortable}
+            Dim c As New DataGridViewImageColumn With {.ImageLayout = DataGridViewImageCellLayout.Zoom, .SortMode = DataGridViewColumnSortMode.NotSortable}
+            c.DefaultCellStyle.NullValue = Nothing
+            Return c
         End Function
     End Class
 

@@ -308,6 +308,8 @@ Namespace Global.DevExpress.XtraGrid.Views.Grid
             G.ColumnHeadersVisible = OptionsView.ShowColumnHeaders
             f.RowHeadersVisible = OptionsView.ShowIndicator
             If Appearance.Row.Options.UseFont Then G.DefaultCellStyle.Font = Appearance.Row.Font : f.DefaultCellStyle.Font = Appearance.Row.Font
+            ' Rows are as high as their font needs.
+            G.RowTemplate.Height = Math.Max(22, If(G.DefaultCellStyle.Font, G.Font).Height + 8)
             If Appearance.HeaderPanel.Options.UseFont Then G.ColumnHeadersDefaultCellStyle.Font = Appearance.HeaderPanel.Font
             If Appearance.HeaderPanel.Options.UseTextOptions Then G.ColumnHeadersDefaultCellStyle.WrapMode = If(Appearance.HeaderPanel.TextOptions.WordWrap = DevExpress.Utils.WordWrap.Wrap, DataGridViewTriState.True, DataGridViewTriState.False)
             If Appearance.FocusedRow.Options.UseBackColor Then G.DefaultCellStyle.SelectionBackColor = Appearance.FocusedRow.BackColor
@@ -317,11 +319,11 @@ Namespace Global.DevExpress.XtraGrid.Views.Grid
             End If
             f.Visible = OptionsView.ShowAutoFilterRow AndAlso vis.Count > 0
             If vis.Count > 0 Then
+                f.RowTemplate.Height = G.RowTemplate.Height
                 f.Rows.Add()
                 For Each fc As DataGridViewColumn In f.Columns
                     If fcur.ContainsKey(fc.Name) Then f.Rows(0).Cells(fc.Index).Value = fcur(fc.Name)
                 Next
-                f.RowTemplate.Height = G.RowTemplate.Height
                 f.Height = f.Rows(0).Height + 1
             End If
             G.ResumeLayout()
@@ -370,7 +372,9 @@ Namespace Global.DevExpress.XtraGrid.Views.Grid
                 Next
             End If
             Dim flt = String.Join(" AND ", parti)
-            If _dv.RowFilter <> flt Then _dv.RowFilter = flt
+            If _dv.RowFilter = flt Then Return
+            CloseEditor()
+            _dv.RowFilter = flt
         End Sub
 
         ' --- data access by row handle ---
@@ -477,7 +481,9 @@ Namespace Global.DevExpress.XtraGrid.Views.Grid
         Public Sub RefreshData()
             If _grid Is Nothing OrElse _upd > 0 Then Return
             Bs.RaiseListChangedEvents = True
-            If G.RowCount <> RowCount Then Bs.ResetBindings(False) Else G.Invalidate()
+            If G.RowCount = RowCount Then G.Invalidate() : Return
+            CloseEditor()
+            Bs.ResetBindings(False)
         End Sub
 
         ' --- columns ---
@@ -601,7 +607,6 @@ Namespace Global.DevExpress.XtraGrid.Views.Grid
         Private Sub Grid_DataError(sender As Object, e As DataGridViewDataErrorEventArgs)
             e.ThrowException = False
             If (e.Context And DataGridViewDataErrorContexts.Commit) <> 0 AndAlso e.Exception IsNot Nothing Then
-Console.WriteLine("DATAERROR " & e.Exception.ToString)
                 MessageBox.Show(e.Exception.Message, "Invalid value", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             End If
         End Sub
