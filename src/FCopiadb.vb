@@ -188,6 +188,7 @@ Public Class FCopiadb
                         trow("campoto") = tc.Rows(xc).Item("COLUMN_NAME").ToString
                         trow("tipoto") = tc.Rows(xc).Item("DATA_TYPE").ToString
                         trow("trovato") = "no matches"
+                        tabella.Rows.Add(trow)
                     End If
                     tabelleto(trow("tabellato")).Add(trow("campoto"))
                 Next
@@ -258,6 +259,8 @@ Public Class FCopiadb
                 t("tabellafrom") = trow("tfrom").ToString
                 t("campofrom") = trow("cfrom").ToString
                 t("tipofrom") = CInt(trow("tyfrom"))
+                t("tabellato") = trow("tto").ToString
+                t("campoto") = trow("cto").ToString
                 tabella.Rows.Add(t)
             Next
             GridControl3.DataSource = tabella
@@ -341,7 +344,7 @@ Public Class FCopiadb
                             ' Brackets let column names with spaces or reserved words pass.
                             sqlst = sqlst & "[" & itm(0) & "],"
                             str1 = str1 & "'" & Replace(trw.Item(itm(0)), "'", "''") & "',"
-                        ElseIf tipo = 4 OrElse tipo = 3 OrElse tipo = 5 Then 'num
+                        ElseIf tipo = 4 OrElse tipo = 3 OrElse tipo = 5 OrElse tipo = 11 Then 'num, yes/no
                             If IsDBNull(trw.Item(itm(0))) Then
                                 trw.Item(itm(0)) = 0
                             End If

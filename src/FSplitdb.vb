@@ -338,6 +338,8 @@ Friend Class FSplitdb
     ''' </summary>
     Private Sub Procedi()
         Try
+            ' The cell still being edited (a tick, an export type) must be posted into the DataTable first.
+            Gridview3.CloseEditor()
 
             Dim tstart As Double = 0
             Dim tend As Double = 30000502102423
