@@ -104,11 +104,10 @@ Namespace Global.DevExpress.XtraEditors.Repository
         End Function
     End Class
 
-    ' Edits a list of checked items held as one string, the checked items joined by ", ".
+    ' Edits a list of checked items held as one string, the checked items joined by ", " (the grid opens it as a checked list).
     Public Class RepositoryItemCheckedComboBoxEdit
         Inherits RepositoryItemButtonEdit
         Public ReadOnly Property Items As New List(Of Object)
-        Public Property SeparatorChar As Char = ","c
     End Class
 
     ' Cell whose editor is a combo box; the grid fills it with RepositoryItemComboBox.Prepara when it is shown.

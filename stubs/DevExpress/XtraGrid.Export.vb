@@ -82,7 +82,7 @@ Namespace Global.DevExpress.XtraGrid
             Dim righe = DatiExport(titoli)
             Dim enc = Function(x As Object) Net.WebUtility.HtmlEncode(Testo(x)).Replace(vbLf, "<br>")
             Dim sb As New Text.StringBuilder
-            sb.AppendLine("<!DOCTYPE html><html><head><meta charset=""utf-8""><title>" & enc(Name) & "</title>")
+            sb.AppendLine("<!DOCTYPE html><html><head><meta charset=""utf-8"">")
             sb.AppendLine("<style>table{border-collapse:collapse;font-family:sans-serif;font-size:10pt}th,td{border:1px solid #999;padding:2px 4px}th{background:#ddd}</style></head><body><table>")
             sb.AppendLine("<tr>" & String.Concat(titoli.Select(Function(t) "<th>" & enc(t) & "</th>")) & "</tr>")
             For Each r In righe
@@ -107,10 +107,6 @@ Namespace Global.DevExpress.XtraGrid
                 sb.AppendLine(String.Join(separator, r.Select(q)))
             Next
             File.WriteAllText(filePath, sb.ToString, New Text.UTF8Encoding(True))
-        End Sub
-
-        Public Sub ExportToCsv(filePath As String)
-            ExportToText(filePath, ",")
         End Sub
 
         ' A table on A4 pages (landscape when there are many columns), the header repeated on every page.

@@ -22,14 +22,13 @@ Namespace Global.DevExpress.XtraGrid
         Friend ReadOnly FilterGrid As New DataGridView With {.Dock = DockStyle.Top, .AutoGenerateColumns = False, .AllowUserToAddRows = False,
             .AllowUserToDeleteRows = False, .ColumnHeadersVisible = False, .RowHeadersWidth = 24, .ScrollBars = ScrollBars.None,
             .AllowUserToResizeRows = False, .Visible = False, .BorderStyle = BorderStyle.None, .BackgroundColor = SystemColors.Window}
-        Private _view As BaseView
+        Friend _view As BaseView
         Private _ds As Object
 
         Public ReadOnly Property ViewCollection As New List(Of BaseView)
         Public ReadOnly Property RepositoryItems As New RepositoryItemCollection
         Public ReadOnly Property LookAndFeel As New DevExpress.LookAndFeel.UserLookAndFeel
         Public Property MenuManager As Object
-        Public Property DataMember As String = ""
 
         Public Sub New()
             Grid.BindingContext = New BindingContext
@@ -66,18 +65,9 @@ Namespace Global.DevExpress.XtraGrid
             Get
                 If TypeOf _ds Is DataTable Then Return _ds
                 If TypeOf _ds Is DataView Then Return CType(_ds, DataView).Table
-                If TypeOf _ds Is DataSet Then
-                    Dim s = CType(_ds, DataSet)
-                    If DataMember <> "" Then Return s.Tables(DataMember)
-                    If s.Tables.Count > 0 Then Return s.Tables(0)
-                End If
                 Return Nothing
             End Get
         End Property
-
-        Public Sub RefreshDataSource()
-            CType(MainView, GridView).RefreshData()
-        End Sub
 
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
         End Sub
@@ -98,7 +88,7 @@ Namespace Global.DevExpress.XtraGrid.Views.Base
         Protected _grid As GridControl
         Protected _init As Integer
 
-        Public Overridable Property GridControl As GridControl
+        Public Property GridControl As GridControl
             Get
                 Return _grid
             End Get
@@ -106,7 +96,7 @@ Namespace Global.DevExpress.XtraGrid.Views.Base
                 If value Is _grid Then Return
                 _grid = value
                 If value IsNot Nothing Then
-                    If value.MainView IsNot Me Then value.MainView = Me
+                    If value._view IsNot Me Then value.MainView = Me
                     Attach()
                 End If
             End Set
@@ -149,24 +139,19 @@ Namespace Global.DevExpress.XtraGrid.Views.Grid
         Public Property ShowGroupPanel As Boolean = True
         Public Property ShowAutoFilterRow As Boolean
         Public Property ColumnAutoWidth As Boolean = True
-        Public Property ShowIndicator As Boolean = True
-        Public Property ShowColumnHeaders As Boolean = True
     End Class
 
     Public Class GridOptionsBehavior
         Public Property Editable As Boolean = True
-        Public Property [ReadOnly] As Boolean
     End Class
 
     Public Class GridOptionsSelection
         Public Property EnableAppearanceFocusedCell As Boolean = True
-        Public Property MultiSelect As Boolean
     End Class
 
     Public Class GridOptionsCustomization
         Public Property AllowColumnMoving As Boolean = True
         Public Property AllowColumnResizing As Boolean = True
-        Public Property AllowSort As Boolean = True
     End Class
 
     Public Class GridOptionsMenu
@@ -176,17 +161,15 @@ Namespace Global.DevExpress.XtraGrid.Views.Grid
     Public Class GridViewAppearances
         Public ReadOnly Property HeaderPanel As New DevExpress.Utils.AppearanceObject
         Public ReadOnly Property Row As New DevExpress.Utils.AppearanceObject
-        Public ReadOnly Property FocusedRow As New DevExpress.Utils.AppearanceObject
     End Class
 
     Public Class RowCellStyleEventArgs
         Inherits EventArgs
         Public ReadOnly Property RowHandle As Integer
         Public ReadOnly Property Column As GridColumn
-        Public ReadOnly Property CellValue As Object
         Public Property Appearance As DevExpress.Utils.AppearanceObject
-        Public Sub New(rowHandle As Integer, column As GridColumn, cellValue As Object, appearance As DevExpress.Utils.AppearanceObject)
-            Me.RowHandle = rowHandle : Me.Column = column : Me.CellValue = cellValue : Me.Appearance = appearance
+        Public Sub New(rowHandle As Integer, column As GridColumn, appearance As DevExpress.Utils.AppearanceObject)
+            Me.RowHandle = rowHandle : Me.Column = column : Me.Appearance = appearance
         End Sub
     End Class
 
@@ -212,6 +195,7 @@ Namespace Global.DevExpress.XtraGrid.Views.Grid
         Private _dv As DataView
         Private _upd As Integer
         Private ReadOnly _imgs As New Dictionary(Of Byte(), Image)
+        Private Shared ReadOnly Vuota As New Bitmap(1, 1)
 
         Public Sub New()
             Columns = New GridColumnCollection(Me)
@@ -233,6 +217,7 @@ Namespace Global.DevExpress.XtraGrid.Views.Grid
             AddHandler G.CellClick, AddressOf Grid_CellClick
             AddHandler G.ColumnWidthChanged, Sub(s, e) SyncFilter()
             AddHandler G.Scroll, Sub(s, e) SyncFilter()
+            AddHandler G.Resize, Sub(s, e) SyncFilter()
             AddHandler _grid.FilterGrid.CellFormatting, AddressOf Filter_CellFormatting
             AddHandler G.EditingControlShowing, AddressOf Grid_EditingControlShowing
             AddHandler _grid.FilterGrid.EditingControlShowing,
@@ -266,6 +251,7 @@ Namespace Global.DevExpress.XtraGrid.Views.Grid
         Friend Overrides Sub Rebuild()
             If _grid Is Nothing OrElse _init > 0 Then Return
             Dim f = _grid.FilterGrid
+            CloseEditor()
             G.SuspendLayout()
             Dim fcur As New Dictionary(Of String, Object)
             If f.RowCount > 0 Then
@@ -283,8 +269,8 @@ Namespace Global.DevExpress.XtraGrid.Views.Grid
                 dc.DataPropertyName = c.FieldName
                 dc.HeaderText = c.GetCaption()
                 dc.Tag = c
-                dc.ReadOnly = Not (OptionsBehavior.Editable AndAlso Not OptionsBehavior.ReadOnly AndAlso c.OptionsColumn.AllowEdit AndAlso Not c.OptionsColumn.ReadOnly)
-                If Not TypeOf dc Is DataGridViewImageColumn Then dc.SortMode = If(OptionsCustomization.AllowSort, DataGridViewColumnSortMode.Automatic, DataGridViewColumnSortMode.NotSortable)
+                dc.ReadOnly = Not (OptionsBehavior.Editable AndAlso c.OptionsColumn.AllowEdit)
+                If Not TypeOf dc Is DataGridViewImageColumn Then dc.SortMode = DataGridViewColumnSortMode.Automatic
                 If c.AppearanceCell.Options.UseBackColor Then dc.DefaultCellStyle.BackColor = c.AppearanceCell.BackColor
                 If autow AndAlso Not c.OptionsColumn.FixedWidth Then
                     dc.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
@@ -298,21 +284,16 @@ Namespace Global.DevExpress.XtraGrid.Views.Grid
                 f.Columns.Add(New DataGridViewTextBoxColumn With {.Name = c.FieldName, .SortMode = DataGridViewColumnSortMode.NotSortable,
                                                                  .AutoSizeMode = DataGridViewAutoSizeColumnMode.None, .Tag = c})
             Next
-            G.ReadOnly = Not OptionsBehavior.Editable OrElse OptionsBehavior.ReadOnly
+            G.ReadOnly = Not OptionsBehavior.Editable
             G.AllowUserToOrderColumns = OptionsCustomization.AllowColumnMoving
             G.AllowUserToResizeColumns = OptionsCustomization.AllowColumnResizing
-            G.MultiSelect = OptionsSelection.MultiSelect
             G.SelectionMode = If(FocusRectStyle = DrawFocusRectStyle.RowFocus OrElse FocusRectStyle = DrawFocusRectStyle.RowFullFocus OrElse Not OptionsSelection.EnableAppearanceFocusedCell,
                                  DataGridViewSelectionMode.FullRowSelect, DataGridViewSelectionMode.CellSelect)
-            G.RowHeadersVisible = OptionsView.ShowIndicator
-            G.ColumnHeadersVisible = OptionsView.ShowColumnHeaders
-            f.RowHeadersVisible = OptionsView.ShowIndicator
             If Appearance.Row.Options.UseFont Then G.DefaultCellStyle.Font = Appearance.Row.Font : f.DefaultCellStyle.Font = Appearance.Row.Font
             ' Rows are as high as their font needs.
             G.RowTemplate.Height = Math.Max(22, If(G.DefaultCellStyle.Font, G.Font).Height + 8)
             If Appearance.HeaderPanel.Options.UseFont Then G.ColumnHeadersDefaultCellStyle.Font = Appearance.HeaderPanel.Font
             If Appearance.HeaderPanel.Options.UseTextOptions Then G.ColumnHeadersDefaultCellStyle.WrapMode = If(Appearance.HeaderPanel.TextOptions.WordWrap = DevExpress.Utils.WordWrap.Wrap, DataGridViewTriState.True, DataGridViewTriState.False)
-            If Appearance.FocusedRow.Options.UseBackColor Then G.DefaultCellStyle.SelectionBackColor = Appearance.FocusedRow.BackColor
             If ColumnPanelRowHeight > 0 Then
                 G.ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.DisableResizing
                 G.ColumnHeadersHeight = ColumnPanelRowHeight
@@ -337,7 +318,7 @@ Namespace Global.DevExpress.XtraGrid.Views.Grid
         ' Keeps the filter strip's columns under the grid's columns.
         Private Sub SyncFilter()
             Dim f = _grid.FilterGrid
-            If Not f.Visible OrElse f.ColumnCount <> G.ColumnCount Then Return
+            If Not OptionsView.ShowAutoFilterRow OrElse f.ColumnCount <> G.ColumnCount Then Return
             For i = 0 To G.ColumnCount - 1
                 f.Columns(i).Width = G.Columns(i).Width
                 f.Columns(i).DisplayIndex = G.Columns(i).DisplayIndex
@@ -359,7 +340,7 @@ Namespace Global.DevExpress.XtraGrid.Views.Grid
         Private Sub ApplyFilter(Optional editCol As Integer = -1, Optional editText As String = Nothing)
             If _dv Is Nothing Then Return
             Dim f = _grid.FilterGrid, parti As New List(Of String)
-            If f.Visible AndAlso f.RowCount > 0 Then
+            If OptionsView.ShowAutoFilterRow AndAlso f.RowCount > 0 Then
                 For Each fc As DataGridViewColumn In f.Columns
                     Dim s = If(fc.Index = editCol, editText, CStr(If(f.Rows(0).Cells(fc.Index).Value, "")))
                     Dim fld = CType(fc.Tag, GridColumn).FieldName
@@ -390,16 +371,8 @@ Namespace Global.DevExpress.XtraGrid.Views.Grid
             Return _dv(rowHandle).Row
         End Function
 
-        Public Function GetFocusedDataRow() As DataRow
-            Return GetDataRow(FocusedRowHandle)
-        End Function
-
         Public Function IsFilterRow(rowHandle As Integer) As Boolean
             Return rowHandle = DevExpress.XtraGrid.GridControl.AutoFilterRowHandle
-        End Function
-
-        Public Function IsValidRowHandle(rowHandle As Integer) As Boolean
-            Return rowHandle >= 0 AndAlso rowHandle < RowCount
         End Function
 
         Public Property FocusedRowHandle As Integer
@@ -413,22 +386,6 @@ Namespace Global.DevExpress.XtraGrid.Views.Grid
                 If G.ColumnCount > 0 Then G.CurrentCell = G.Rows(value).Cells(Math.Max(0, c))
             End Set
         End Property
-
-        Public Function GetSelectedRows() As Integer()
-            Dim l = G.SelectedCells.Cast(Of DataGridViewCell).Select(Function(c) c.RowIndex).Distinct.OrderBy(Function(r) r).ToList
-            If l.Count = 0 AndAlso RowCount > 0 Then l.Add(FocusedRowHandle)
-            Return l.ToArray
-        End Function
-
-        Public Function GetRowCellValue(rowHandle As Integer, column As GridColumn) As Object
-            Dim r = GetDataRow(rowHandle)
-            If r Is Nothing OrElse Not r.Table.Columns.Contains(column.FieldName) Then Return Nothing
-            Return r(column.FieldName)
-        End Function
-
-        Public Function GetRowCellValue(rowHandle As Integer, fieldName As String) As Object
-            Return GetRowCellValue(rowHandle, Columns(fieldName))
-        End Function
 
         ' Writes the value to the row and raises CellValueChanged, as an edit in the grid does.
         Public Sub SetRowCellValue(rowHandle As Integer, column As GridColumn, value As Object)
@@ -463,10 +420,6 @@ Namespace Global.DevExpress.XtraGrid.Views.Grid
             Return True
         End Function
 
-        Public Sub HideEditor()
-            If G.IsCurrentCellInEditMode Then G.CancelEdit() : G.EndEdit()
-        End Sub
-
         Public Sub BeginDataUpdate()
             _upd += 1
             Bs.RaiseListChangedEvents = False
@@ -499,14 +452,6 @@ Namespace Global.DevExpress.XtraGrid.Views.Grid
             Columns.AddRange(l.ToArray)
         End Sub
 
-        Public Sub BestFitColumns()
-            For Each dc As DataGridViewColumn In G.Columns
-                Dim w = dc.GetPreferredWidth(DataGridViewAutoSizeColumnMode.AllCells, True)
-                CType(dc.Tag, GridColumn)._width = w
-                If dc.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill Then dc.FillWeight = Math.Max(1, w) Else dc.Width = w
-            Next
-        End Sub
-
         ' --- grid events ---
 
         Private Sub Grid_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs)
@@ -514,30 +459,29 @@ Namespace Global.DevExpress.XtraGrid.Views.Grid
             Dim col = CType(G.Columns(e.ColumnIndex).Tag, GridColumn)
             If TypeOf G.Columns(e.ColumnIndex) Is DataGridViewImageColumn Then
                 Dim b = TryCast(e.Value, Byte())
-                If b IsNot Nothing Then
-                    If Not _imgs.ContainsKey(b) Then
-                        Try
-                            _imgs(b) = Image.FromStream(New IO.MemoryStream(b))
-                        Catch
-                            _imgs(b) = Nothing
-                        End Try
-                    End If
-                    e.Value = _imgs(b)
-                ElseIf Not TypeOf e.Value Is Image Then
-                    e.Value = Nothing
+                If b IsNot Nothing AndAlso Not _imgs.ContainsKey(b) Then
+                    Try
+                        _imgs(b) = Image.FromStream(New IO.MemoryStream(b))
+                    Catch
+                        _imgs(b) = Nothing
+                    End Try
                 End If
+                e.Value = If(b IsNot Nothing, _imgs(b), TryCast(e.Value, Image))
+                If e.Value Is Nothing Then e.Value = Vuota
                 e.FormattingApplied = True
             End If
             Dim a As New DevExpress.Utils.AppearanceObject
-            RaiseEvent RowCellStyle(Me, New RowCellStyleEventArgs(e.RowIndex, col, GetRowCellValue(e.RowIndex, col), a))
+            RaiseEvent RowCellStyle(Me, New RowCellStyleEventArgs(e.RowIndex, col, a))
             ApplyAppearance(a, e.CellStyle)
         End Sub
 
         Private Sub Filter_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs)
             If e.RowIndex < 0 OrElse e.ColumnIndex < 0 Then Return
             Dim a As New DevExpress.Utils.AppearanceObject
-            RaiseEvent RowCellStyle(Me, New RowCellStyleEventArgs(DevExpress.XtraGrid.GridControl.AutoFilterRowHandle, CType(_grid.FilterGrid.Columns(e.ColumnIndex).Tag, GridColumn), e.Value, a))
+            RaiseEvent RowCellStyle(Me, New RowCellStyleEventArgs(DevExpress.XtraGrid.GridControl.AutoFilterRowHandle, CType(_grid.FilterGrid.Columns(e.ColumnIndex).Tag, GridColumn), a))
             ApplyAppearance(a, e.CellStyle)
+            e.CellStyle.SelectionBackColor = e.CellStyle.BackColor
+            e.CellStyle.SelectionForeColor = e.CellStyle.ForeColor
         End Sub
 
         Private Shared Sub ApplyAppearance(a As DevExpress.Utils.AppearanceObject, s As DataGridViewCellStyle)
@@ -580,19 +524,21 @@ Namespace Global.DevExpress.XtraGrid.Views.Grid
             If it Is Nothing Then Return
             e.Cancel = True
             Dim rh = e.RowIndex
-            Dim vecchio = CStr(If(TypeOf G.Rows(rh).Cells(e.ColumnIndex).Value Is DBNull, "", G.Rows(rh).Cells(e.ColumnIndex).Value))
-            Dim scelti = vecchio.Split(it.SeparatorChar).Select(Function(x) x.Trim).ToList
-            Dim lst As New CheckedListBox With {.CheckOnClick = True, .BorderStyle = BorderStyle.None, .Font = G.Font, .IntegralHeight = False}
+            Dim v = G.Rows(rh).Cells(e.ColumnIndex).Value
+            Dim scelti = If(IsDBNull(v), "", CStr(v)).Split(","c).Select(Function(x) x.Trim).ToList
+            Dim lst As New CheckedListBox With {.CheckOnClick = True, .BorderStyle = BorderStyle.None, .Font = If(G.DefaultCellStyle.Font, G.Font), .IntegralHeight = False}
             For Each o In it.Items
                 lst.Items.Add(o, scelti.Contains(CStr(o)))
             Next
+            Dim testo = Function() String.Join(", ", lst.CheckedItems.Cast(Of Object).Select(Function(x) CStr(x)))
+            Dim vecchio = testo()
             Dim rc = G.GetCellDisplayRectangle(e.ColumnIndex, rh, False)
             lst.Size = New Size(Math.Max(rc.Width, 150), Math.Min(300, Math.Max(1, it.Items.Count) * lst.ItemHeight + 8))
             Dim dd As New ToolStripDropDown With {.Padding = Padding.Empty}
             dd.Items.Add(New ToolStripControlHost(lst) With {.AutoSize = False, .Size = lst.Size, .Margin = Padding.Empty, .Padding = Padding.Empty})
             AddHandler dd.Closed,
                 Sub()
-                    Dim nuovo = String.Join(it.SeparatorChar & " ", lst.CheckedItems.Cast(Of Object).Select(Function(x) CStr(x)))
+                    Dim nuovo = testo()
                     If nuovo = vecchio Then Return
                     Dim r = GetDataRow(rh)
                     Dim ed As New DevExpress.XtraEditors.CheckedComboBoxEdit
@@ -618,23 +564,22 @@ Namespace Global.DevExpress.XtraGrid.Views.Grid
 
         ' pt is in GridControl coordinates.
         Public Function CalcHitInfo(pt As Point) As GridHitInfo
-            Dim hi As New GridHitInfo With {.HitPoint = pt}
+            Dim hi As New GridHitInfo
             If _grid Is Nothing Then Return hi
             Dim f = _grid.FilterGrid
             If f.Visible AndAlso f.Bounds.Contains(pt) Then
                 Dim hf = f.HitTest(pt.X - f.Left, pt.Y - f.Top)
                 If hf.Type = DataGridViewHitTestType.Cell Then
-                    hi.InRowCell = True : hi.InRow = True
+                    hi.InRowCell = True
                     hi.RowHandle = DevExpress.XtraGrid.GridControl.AutoFilterRowHandle
                     hi.Column = CType(f.Columns(hf.ColumnIndex).Tag, GridColumn)
                 End If
                 Return hi
             End If
             Dim h = G.HitTest(pt.X - G.Left, pt.Y - G.Top)
-            If h.RowIndex >= 0 Then hi.InRow = True : hi.RowHandle = h.RowIndex
+            If h.RowIndex >= 0 Then hi.RowHandle = h.RowIndex
             If h.ColumnIndex >= 0 Then hi.Column = CType(G.Columns(h.ColumnIndex).Tag, GridColumn)
             hi.InRowCell = h.Type = DataGridViewHitTestType.Cell
-            hi.InColumn = h.Type = DataGridViewHitTestType.ColumnHeader
             Return hi
         End Function
     End Class
@@ -643,10 +588,7 @@ End Namespace
 
 Namespace Global.DevExpress.XtraGrid.Views.Grid.ViewInfo
     Public Class GridHitInfo
-        Public Property HitPoint As Point
         Public Property InRowCell As Boolean
-        Public Property InRow As Boolean
-        Public Property InColumn As Boolean
         Public Property RowHandle As Integer = DevExpress.XtraGrid.GridControl.InvalidRowHandle
         Public Property Column As GridColumn
     End Class
@@ -656,7 +598,6 @@ Namespace Global.DevExpress.XtraGrid.Columns
 
     Public Class OptionsColumn
         Public Property AllowEdit As Boolean = True
-        Public Property [ReadOnly] As Boolean
         Public Property AllowMove As Boolean = True
         Public Property FixedWidth As Boolean
     End Class
@@ -665,13 +606,11 @@ Namespace Global.DevExpress.XtraGrid.Columns
         Inherits Component
 
         Friend View As GridView
-        Private _field As String = "", _caption As String = "", _vi As Integer = -1, _edit As RepositoryItem
-        Friend _width As Integer = 75
+        Private _field As String = "", _caption As String = "", _vi As Integer = -1, _edit As RepositoryItem, _width As Integer = 75
 
         Public Property Name As String = ""
         Public ReadOnly Property OptionsColumn As New OptionsColumn
         Public ReadOnly Property AppearanceCell As New DevExpress.Utils.AppearanceObject
-        Public ReadOnly Property AppearanceHeader As New DevExpress.Utils.AppearanceObject
 
         Private Sub Changed()
             If View IsNot Nothing Then View.Rebuild()
@@ -750,12 +689,6 @@ Namespace Global.DevExpress.XtraGrid.Columns
             _view = view
         End Sub
 
-        Default Public Overloads ReadOnly Property Item(fieldName As String) As GridColumn
-            Get
-                Return ColumnByFieldName(fieldName)
-            End Get
-        End Property
-
         Public Function ColumnByFieldName(fieldName As String) As GridColumn
             Return Me.FirstOrDefault(Function(c) String.Equals(c.FieldName, fieldName, StringComparison.OrdinalIgnoreCase))
         End Function
@@ -768,21 +701,9 @@ Namespace Global.DevExpress.XtraGrid.Columns
             _view.Rebuild()
         End Sub
 
-        Public Function AddField(fieldName As String) As GridColumn
-            Dim c As New GridColumn With {.FieldName = fieldName}
-            Add(c)
-            Return c
-        End Function
-
         Protected Overrides Sub InsertItem(index As Integer, item As GridColumn)
             MyBase.InsertItem(index, item)
             item.View = _view
-            _view.Rebuild()
-        End Sub
-
-        Protected Overrides Sub RemoveItem(index As Integer)
-            Me(index).View = Nothing
-            MyBase.RemoveItem(index)
             _view.Rebuild()
         End Sub
 
