@@ -141,7 +141,7 @@ Class CNT
         Dim Percorso(4) As String
         Dim A As Integer = Len(NomeFile)
         Do While A >= 1
-            If Mid(NomeFile, A, 1) = "\" Then
+            If Mid(NomeFile, A, 1) = "\" Or Mid(NomeFile, A, 1) = "/" Then
                 Exit Do
             End If
             A = A - 1

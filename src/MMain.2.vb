@@ -2115,7 +2115,7 @@ Partial Module MMain
                 Dim files1() As String = Directory.GetFiles(PercorsoTemp)
                 Dim obv As New Dictionary(Of String, String)
                 For Each file In files1
-                    Dim ff As DatPercorsoFile = SmontaPercorso(Replace(file, "/", "\"))
+                    Dim ff As DatPercorsoFile = SmontaPercorso(file)
                     ' When two temporary files share a NomeFile, the first one found wins.
                     If Not obv.ContainsKey(ff.NomeFile) Then
                         obv.Add(ff.NomeFile, ff.NomeFileCompleto)

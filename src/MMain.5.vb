@@ -112,10 +112,10 @@ Partial Module MMain
         Dim Parti(4) As String
         Dim c As Integer
 
-        ' If there is no backslash, c ends at 0, the name is the whole string and the folder is
-        ' "". For "C:\a\b.txt" the folder is "C:\a\" and the name is "b.txt".
+        ' If there is no backslash (or slash, as Mono writes paths), c ends at 0, the name is the whole
+        ' string and the folder is "". For "C:\a\b.txt" the folder is "C:\a\" and the name is "b.txt".
         For c = Len(NomeFile) To 1 Step -1
-            If Mid(NomeFile, c, 1) = "\" Then Exit For
+            If Mid(NomeFile, c, 1) = "\" Or Mid(NomeFile, c, 1) = "/" Then Exit For
         Next
         Parti(1) = Mid(NomeFile, c + 1)
         Parti(2) = Left(NomeFile, c)
