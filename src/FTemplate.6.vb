@@ -134,10 +134,9 @@ Partial Class FTemplate
             Dim chiavi As New List(Of Double)(frmcat.p.Keys)
 
             For Each r As DataRow In datir.Rows()
-                ' Rows are remapped before Permessi is updated, so this fallback uses the category
-                ' name as it was before the dialog.
+                ' An empty value takes the name the dialog gave the 0 category.
                 If r.Item("valore") = "" Then
-                    r.Item("valore") = Permessi(0)
+                    r.Item("valore") = frmcat.p(0).Item(0)
                 Else
                     Dim nvl As String = ""
                     ' Each name matching Item(1) of an entry is replaced by that entry's Item(0).
@@ -159,7 +158,7 @@ Partial Class FTemplate
                         nvl = Mid(nvl, 1, Len(nvl) - 2)
                         r.Item("valore") = nvl
                     Else
-                        r.Item("valore") = Permessi(0)
+                        r.Item("valore") = frmcat.p(0).Item(0)
                     End If
                 End If
             Next
