@@ -240,6 +240,7 @@ Partial Module MMain
     Public Function CaricaPacchetto(ByVal Percorso As String, ByRef errore As String) As Dictionary(Of String, Object)
         NT.SvuotaTEMP()
         Using ziparchive As Ionic.Zip.ZipFile = Ionic.Zip.ZipFile.Read(Percorso)
+            ziparchive.Password = "dif33"
             EstraiArchivio(ziparchive, PercorsoTemp)
         End Using
         Dim jsonprodotti As Dictionary(Of String, Object) = Newtonsoft.Json.JsonConvert.DeserializeObject(Of Dictionary(Of String, Object))(File.ReadAllText(PercorsoTemp & "estrazione.txt"))
