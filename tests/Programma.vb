@@ -16,6 +16,7 @@ Public Module Programma
     ''' <summary>What to do with the next modal window of the program itself (FSQL, FCategorie...).</summary>
     Public Azioni As New Queue(Of Action(Of Form))
     Private avviato As Boolean = False
+    Private Visti As New Dictionary(Of Form, Date)
 
     Public Sub Avvia()
         If avviato Then Exit Sub
@@ -75,6 +76,9 @@ Public Module Programma
                 If Azioni.Count > 0 Then Azioni.Dequeue()(f)
                 Continue For
             End If
+            ' Mono's file dialog reads its folder on another thread: it is answered once that has had time to end.
+            If Not Visti.ContainsKey(f) Then Visti(f) = Now
+            If f.GetType.Name = "DialogForm" AndAlso Now < Visti(f).AddSeconds(1) Then Exit For
             Dim risposta As String = If(Risposte.Count > 0, Risposte.Dequeue, "OK")
             Dim testo = f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
             If testo IsNot Nothing Then Messaggi.Add(testo.GetValue(f))
