@@ -28,6 +28,7 @@ Public Class AperturaTests
         Risposte.Enqueue(P)
         UI(Sub() MMain.FM.BarButtonItem1.PerformClick())
         Assert.Equal(Finestre, UI(Function() MMain.FM.ListaForm.Count))
-        Assert.NotEqual("Ready", UI(Function() MMain.FM.Label1.Text))
+        Assert.Equal("1", MMain.Errore.CodiceErrore)
+        Assert.NotEqual("", MMain.Errore.MessaggioErrore)
     End Sub
 End Class
