@@ -1,5 +1,5 @@
 ' Stand-in for DevExpress Docking2010 DocumentManager / TabbedView: the MDI children of MdiParent stay plain
-' Windows Forms MDI children; the settings are kept.
+' Windows Forms MDI children, shown maximized as the tabbed view shows its documents; the settings are kept.
 Imports System.ComponentModel
 Imports DevExpress.Utils
 
@@ -36,7 +36,18 @@ Namespace Global.DevExpress.XtraBars.Docking2010
         Inherits Component
         Implements ISupportInitialize
         Public Property BarAndDockingController As BarAndDockingController
+        Private WithEvents _MdiParent As Form
         Public Property MdiParent As Form
+            Get
+                Return _MdiParent
+            End Get
+            Set(value As Form)
+                _MdiParent = value
+            End Set
+        End Property
+        Private Sub Attivato(sender As Object, e As EventArgs) Handles _MdiParent.MdiChildActivate
+            If _MdiParent.ActiveMdiChild IsNot Nothing Then _MdiParent.ActiveMdiChild.WindowState = FormWindowState.Maximized
+        End Sub
         Public Property MenuManager As Object
         Public Property View As Views.BaseView
         Public ReadOnly Property ViewCollection As New List(Of Views.BaseView)
