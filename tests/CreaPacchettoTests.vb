@@ -25,8 +25,6 @@ Public Class CreaPacchettoTests
                                      T.Save(D, TXTextControl.BinaryStreamType.InternalUnicodeFormat)
                                      Return Convert.ToBase64String(D)
                                  End Function)
-        Dim Voce = Function(Tabella As String, G As String, C As JObject) New JObject From {
-            {"gguid", G}, {"tid", 1}, {"arc", 0}, {"ut", "u"}, {"uta", "u"}, {"client", 0}, {"tablename", Tabella}, {"command", "insert"}, {"cvalues", C.ToString(Formatting.None)}}
         Dim Stampa = JObject.Parse("{gguid:'p1',printname:'Invoice',tablename:'orders',displayable:1,printmobile:'{}'}")
         Stampa("printwindows") = New JObject From {{"blocchi", New JArray(New JObject From {{"corpo", Corpo}})},
             {"stringhesql", JArray.Parse("[{copy:0,id:1,stringasql:'SELECT * FROM orders',tablename:'orders'}]")}}.ToString(Formatting.None)
@@ -46,6 +44,22 @@ Public Class CreaPacchettoTests
             Z.AddEntry("estrazione.txt", P.ToString(Formatting.None))
             Z.AddEntry("img1.png", Immagine.ToArray)
             Z.Save(Percorso)
+        End Using
+    End Sub
+
+    ''' <summary>A sync_box entry that inserts C into Tabella.</summary>
+    Friend Shared Function Voce(Tabella As String, G As String, C As JObject) As JObject
+        Return New JObject From {{"gguid", G}, {"tid", 1}, {"arc", 0}, {"ut", "u"}, {"uta", "u"}, {"client", 0}, {"tablename", Tabella}, {"command", "insert"}, {"cvalues", C.ToString(Formatting.None)}}
+    End Function
+
+    ''' <summary>Lets Cambia edit the estrazione.txt of the package at Percorso.</summary>
+    Friend Shared Sub CambiaPacchetto(Percorso As String, Cambia As Action(Of JObject))
+        Using Z = ZipFile.Read(Percorso)
+            Z.Password = "dif33"
+            Dim J = JObject.Parse(New StreamReader(Z("estrazione.txt").OpenReader).ReadToEnd)
+            Cambia(J)
+            Z.UpdateEntry("estrazione.txt", J.ToString(Formatting.None))
+            Z.Save()
         End Using
     End Sub
 

@@ -26,21 +26,14 @@ Public Class ModificaPacchettoTests
     Private Shared Function Prova(Optional Cambia As Action(Of JObject) = Nothing) As String
         Dim P = Path.Combine(Path.GetTempPath, "modifica_" & Guid.NewGuid.ToString("N") & ".nios4")
         CreaPacchettoTests.PacchettoDiProva(P)
-        Using Z = ZipFile.Read(P)
-            Z.Password = "dif33"
-            Dim S As New MemoryStream
-            Z("estrazione.txt").Extract(S)
-            S.Position = 0
-            Dim J = JObject.Parse(New StreamReader(S).ReadToEnd)
+        CreaPacchettoTests.CambiaPacchetto(P, Sub(J)
             Aggiungi(J, "tables", "{gguid:'t2',tablename:'customers'" & Tab) : Aggiungi(J, "tables", "{gguid:'t3',tablename:'items'" & Tab)
             Aggiungi(J, "fields", "{gguid:'c2',tablename:'customers',fieldname:'name'" & Cam) : Aggiungi(J, "fields", "{gguid:'c3',tablename:'items',fieldname:'qty'" & Cam)
             Dim Corpo = MMain.NT.CRIPTA("{NAME:'Sales',REP1:'a = 1',REP2:'b = 2',REP3:'c = 3',ACTIONS:[{NAME:'Send',REP:'send()'}]}", "")
             Aggiungi(J, "sync_box", "{gguid:'r7',reportname:'Sales',reportgroup:'',reporttype:7,displayable:1,reportbody:""{BODY:'" & Corpo & "'}""}", "so_reports")
             Aggiungi(J, "sync_box", "{gguid:'r1',reportname:'List',reportgroup:'',reporttype:1,displayable:1,reportbody:""{TAB:'orders'}""}", "so_reports")
             If Cambia IsNot Nothing Then Cambia(J)
-            Z.UpdateEntry("estrazione.txt", J.ToString)
-            Z.Save()
-        End Using
+        End Sub)
         Return P
     End Function
 

@@ -14,22 +14,15 @@ Public Class PermessiTabelleTests
     Private Shared Function Apri() As FTemplate
         Dim P = Path.Combine(Path.GetTempPath, "permessi_" & Guid.NewGuid.ToString("N") & ".nios4")
         CreaPacchettoTests.PacchettoDiProva(P)
-        Using Z = ZipFile.Read(P)
-            Z.Password = "dif33"
-            Dim S As New MemoryStream
-            Z("estrazione.txt").Extract(S)
-            Dim J = JObject.Parse(New StreamReader(New MemoryStream(S.ToArray)).ReadToEnd)
+        CreaPacchettoTests.CambiaPacchetto(P, Sub(J)
             CType(J("tables"), JArray).Add(JObject.Parse("{gguid:'t2',tablename:'customers',lgroup:'',newlabel:'',tablelabel:'Customers',displayable:9,eliminable:1,editable:1,syncyes:0,syncsel:0,expressions:'',param:''}"))
             CType(J("fields"), JArray).Add(JObject.Parse("{gguid:'c2',tablename:'customers',fieldname:'name',panel:'Main',fieldlabel:'Name',fieldlabel2:'Name',displayable:1,eliminable:0,editable:1,fieldtype:0,style:'{}',param:''}"))
             For Each V In {"so_categories|k2|{gguid:'k2',categoryname:'Warehouse',bitwiseindex:16}", "orders|r1|{gguid:'r1',total:12,customer:'Rossi'}",
                            "orders|r2|{gguid:'r2',total:7,customer:'Bianchi; B'}", "customers|r3|{gguid:'r3',name:'Verdi',tags:{vip:1}}"}
                 Dim X = V.Split("|"c)
-                CType(J("sync_box"), JArray).Add(New JObject From {{"gguid", X(1)}, {"tid", 1}, {"arc", 0}, {"ut", "u"}, {"uta", "u"}, {"client", 0},
-                                                                  {"tablename", X(0)}, {"command", "insert"}, {"cvalues", JObject.Parse(X(2)).ToString(Formatting.None)}})
+                CType(J("sync_box"), JArray).Add(CreaPacchettoTests.Voce(X(0), X(1), JObject.Parse(X(2))))
             Next
-            Z.UpdateEntry("estrazione.txt", J.ToString)
-            Z.Save()
-        End Using
+        End Sub)
         Return CreaPacchettoTests.Apri(P)
     End Function
 

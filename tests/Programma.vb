@@ -26,8 +26,8 @@ Public Module Programma
         For Each f In {"data.mdb", "DUMMY.mdb", "tiddata.txt"}
             If File.Exists(Path.Combine(d, f)) Then File.Delete(Path.Combine(d, f))
         Next
-        Sqlite(Path.Combine(d, "data.mdb"), Path.Combine(d, "data.sql"))
-        Sqlite(Path.Combine(d, "DUMMY.mdb"), Path.Combine(d, "DUMMY.sql"))
+        Sq(Path.Combine(d, "data.mdb"), File.ReadAllText(Path.Combine(d, "data.sql")))
+        Sq(Path.Combine(d, "DUMMY.mdb"), File.ReadAllText(Path.Combine(d, "DUMMY.sql")))
         ' No test reaches the coded update server: the setting points at a closed port of this machine.
         File.WriteAllText(Path.Combine(d, "data.json"), "{""DEVELOPER"":1,""UPDATESERVER"":""http://127.0.0.1:9/""}")
         Dim t As New Thread(Sub() MMain.Main())
@@ -46,12 +46,15 @@ Public Module Programma
            End Sub)
     End Sub
 
-    Private Sub Sqlite(db As String, sql As String)
-        Dim p = Process.Start(New ProcessStartInfo("sqlite3", """" & db & """") With {.RedirectStandardInput = True, .UseShellExecute = False})
-        p.StandardInput.Write(File.ReadAllText(sql))
+    ''' <summary>Runs SQL on a SQLite file (an ".mdb" of the Jet stand-in) with sqlite3; returns what it prints.</summary>
+    Friend Function Sq(Db As String, Sql As String) As String
+        Dim p = Process.Start(New ProcessStartInfo("sqlite3", """" & Db & """") With {.RedirectStandardInput = True, .RedirectStandardOutput = True, .UseShellExecute = False})
+        p.StandardInput.Write(Sql)
         p.StandardInput.Close()
+        Dim r = p.StandardOutput.ReadToEnd.Trim
         p.WaitForExit()
-    End Sub
+        Return r
+    End Function
 
     Public Sub UI(a As Action)
         Avvia()

@@ -8,16 +8,6 @@ Public Class ServerTests
     Private Shared ReadOnly Bin As String = Path.GetDirectoryName(GetType(ServerTests).Assembly.Location)
     Private Shared ReadOnly Tid As String = Path.Combine(Bin, "data", "tiddata.txt")
 
-    ''' <summary>Runs SQL on a SQLite file (an ".mdb" of the Jet stand-in) with sqlite3; returns what it prints.</summary>
-    Private Shared Function Sq(Db As String, Sql As String) As String
-        Dim p = Process.Start(New ProcessStartInfo("sqlite3", """" & Db & """") With {.RedirectStandardInput = True, .RedirectStandardOutput = True, .UseShellExecute = False})
-        p.StandardInput.Write(Sql)
-        p.StandardInput.Close()
-        Dim r = p.StandardOutput.ReadToEnd.Trim
-        p.WaitForExit()
-        Return r
-    End Function
-
     Private Shared Sub Finche(Condizione As Func(Of Boolean))
         Dim Fine = Now.AddSeconds(60)
         Do Until Condizione()

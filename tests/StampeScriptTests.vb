@@ -19,20 +19,14 @@ Public Class StampeScriptTests
                 Return New JObject From {{"corpo", Convert.ToBase64String(D)}}
             End Function)))
         Dim Finestra = New JObject From {{"blocchi", Blocchi}, {"stringhesql", JArray.Parse("[{copy:0,id:1,stringasql:'SELECT * FROM receipts',tablename:'receipts'},{copy:1,id:2,stringasql:'SELECT * FROM lines',tablename:'lines'}]")}}
-        Dim Voce = Function(Tabella As String, G As String, C As JObject) New JObject From {
-            {"gguid", G}, {"tid", 1}, {"arc", 0}, {"ut", "u"}, {"uta", "u"}, {"client", 0}, {"tablename", Tabella}, {"command", "insert"}, {"cvalues", C.ToString(Formatting.None)}}
         Dim Stampa = Function(G As String, Nome As String, W As JObject) New JObject From {{"gguid", G}, {"printname", Nome}, {"tablename", "orders"}, {"displayable", 1}, {"printmobile", "{}"}, {"printwindows", W.ToString(Formatting.None)}}
         Dim Script = JObject.Parse("{gguid:'s2',scriptname:'Admin',tablename:'orders',scriptenable:1}")
         Script("scriptbody") = MMain.NT.CRIPTA("{""D-ONE"":1,""BODY"":""y = 2""}", "")
-        Using Z = ZipFile.Read(Percorso)
-            Z.Password = "dif33"
-            Dim P = JObject.Parse(New StreamReader(Z("estrazione.txt").OpenReader).ReadToEnd)
-            CType(P("sync_box"), JArray).Add(Voce("so_prints", "p2", Stampa("p2", "Receipt", Finestra)))
-            CType(P("sync_box"), JArray).Add(Voce("so_prints", "p3", Stampa("p3", "Empty", New JObject)))
-            CType(P("sync_box"), JArray).Add(Voce("so_scriptslua", "s2", Script))
-            Z.UpdateEntry("estrazione.txt", P.ToString(Formatting.None))
-            Z.Save()
-        End Using
+        CreaPacchettoTests.CambiaPacchetto(Percorso, Sub(P)
+            CType(P("sync_box"), JArray).Add(CreaPacchettoTests.Voce("so_prints", "p2", Stampa("p2", "Receipt", Finestra)))
+            CType(P("sync_box"), JArray).Add(CreaPacchettoTests.Voce("so_prints", "p3", Stampa("p3", "Empty", New JObject)))
+            CType(P("sync_box"), JArray).Add(CreaPacchettoTests.Voce("so_scriptslua", "s2", Script))
+        End Sub)
     End Sub
 
     ' A folder of its own keeps the file dialogs' listings short.

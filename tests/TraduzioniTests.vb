@@ -13,15 +13,7 @@ Public Class TraduzioniTests
     Private Shared Function Apri() As FTemplate
         Dim P = Path.Combine(Path.GetTempPath, "traduzioni_" & Guid.NewGuid.ToString("N") & ".nios4")
         CreaPacchettoTests.PacchettoDiProva(P)
-        Using Z = ZipFile.Read(P)
-            Z.Password = "dif33"
-            Dim S As New MemoryStream
-            Z("estrazione.txt").Extract(S)
-            Dim J = JObject.Parse(New StreamReader(New MemoryStream(S.ToArray)).ReadToEnd)
-            CType(J("tables"), JArray).Add(JObject.Parse("{gguid:'t2',tablename:'archive',lgroup:'',newlabel:'',tablelabel:'Orders',displayable:1,eliminable:1,editable:1,syncyes:0,syncsel:0,expressions:'',param:''}"))
-            Z.UpdateEntry("estrazione.txt", J.ToString)
-            Z.Save()
-        End Using
+        CreaPacchettoTests.CambiaPacchetto(P, Sub(J) CType(J("tables"), JArray).Add(JObject.Parse("{gguid:'t2',tablename:'archive',lgroup:'',newlabel:'',tablelabel:'Orders',displayable:1,eliminable:1,editable:1,syncyes:0,syncsel:0,expressions:'',param:''}")))
         Return CreaPacchettoTests.Apri(P)
     End Function
 

@@ -215,22 +215,10 @@ Namespace Global.TXTextControl
     End Class
 
     Public Class TableCollection
-        Implements IEnumerable
-        Private ReadOnly T As TextControl
+        Inherits ParteCollection(Of Table)
         Friend Sub New(t As TextControl)
-            Me.T = t
+            MyBase.New(t)
         End Sub
-        Private Function Lista() As List(Of Table)
-            Return T.Elementi.OfType(Of Table).ToList
-        End Function
-        Public ReadOnly Property Count As Integer
-            Get
-                Return Lista.Count
-            End Get
-        End Property
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return Lista.GetEnumerator
-        End Function
         Friend Function NuovoID() As Integer
             Return Lista.Select(Function(x) x.ID).DefaultIfEmpty(0).Max + 1
         End Function

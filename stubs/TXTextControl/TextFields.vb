@@ -47,21 +47,22 @@ Namespace Global.TXTextControl
         End Property
     End Class
 
-    Public Class TextFieldCollection
+    ''' <summary>The parts of one kind (text fields, images, tables) of a TextControl, in text order.</summary>
+    Public MustInherit Class ParteCollection(Of X As TextPart)
         Implements IEnumerable
-        Private ReadOnly T As TextControl
+        Protected ReadOnly T As TextControl
         Friend Sub New(t As TextControl)
             Me.T = t
         End Sub
-        Private Function Lista() As List(Of TextField)
-            Return T.Elementi.OfType(Of TextField).ToList
+        Protected Function Lista() As List(Of X)
+            Return T.Elementi.OfType(Of X).ToList
         End Function
         Public ReadOnly Property Count As Integer
             Get
                 Return Lista.Count
             End Get
         End Property
-        Default Public ReadOnly Property Item(i As Integer) As TextField
+        Default Public ReadOnly Property Item(i As Integer) As X
             Get
                 Return Lista()(i)
             End Get
@@ -69,6 +70,13 @@ Namespace Global.TXTextControl
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return Lista.GetEnumerator
         End Function
+    End Class
+
+    Public Class TextFieldCollection
+        Inherits ParteCollection(Of TextField)
+        Friend Sub New(t As TextControl)
+            MyBase.New(t)
+        End Sub
 
         ''' <summary>The field at the input position, or Nothing.</summary>
         Public Function GetItem() As TextField
@@ -147,27 +155,10 @@ Namespace Global.TXTextControl
     End Class
 
     Public Class ImageCollection
-        Implements IEnumerable
-        Private ReadOnly T As TextControl
+        Inherits ParteCollection(Of Image)
         Friend Sub New(t As TextControl)
-            Me.T = t
+            MyBase.New(t)
         End Sub
-        Private Function Lista() As List(Of Image)
-            Return T.Elementi.OfType(Of Image).ToList
-        End Function
-        Public ReadOnly Property Count As Integer
-            Get
-                Return Lista.Count
-            End Get
-        End Property
-        Default Public ReadOnly Property Item(i As Integer) As Image
-            Get
-                Return Lista()(i)
-            End Get
-        End Property
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return Lista.GetEnumerator
-        End Function
 
         ''' <summary>The image at the input position, or Nothing.</summary>
         Public Function GetItem() As Image
