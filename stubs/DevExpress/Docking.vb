@@ -1,5 +1,6 @@
 ' Stand-in for DevExpress Docking2010 DocumentManager / TabbedView: the MDI children of MdiParent stay plain
-' Windows Forms MDI children, shown maximized as the tabbed view shows its documents; the settings are kept.
+' Windows Forms MDI children, shown maximized as the tabbed view shows its documents, with a strip of tabs above
+' them (one per open document, the active one checked) that brings a document to the front; the settings are kept.
 Imports System.ComponentModel
 Imports DevExpress.Utils
 
@@ -45,8 +46,41 @@ Namespace Global.DevExpress.XtraBars.Docking2010
                 _MdiParent = value
             End Set
         End Property
+        Private WithEvents _Client As MdiClient
+        Friend ReadOnly Schede As New ToolStrip With {.GripStyle = ToolStripGripStyle.Hidden, .Dock = DockStyle.Top, .Visible = False}
+
         Private Sub Attivato(sender As Object, e As EventArgs) Handles _MdiParent.MdiChildActivate
             If _MdiParent.ActiveMdiChild IsNot Nothing Then _MdiParent.ActiveMdiChild.WindowState = FormWindowState.Maximized
+            AggiornaSchede()
+        End Sub
+
+        ''' <summary>
+        ''' A form shown before it became an MDI child gets a new window from Mono, which leaves it not Created, so the
+        ''' controls it had hidden (its other tab pages) would never be made: it is created again once that is over.
+        ''' </summary>
+        Private Sub Aggiunto(sender As Object, e As ControlEventArgs) Handles _Client.ControlAdded
+            Dim f = CType(e.Control, Form)
+            _MdiParent.BeginInvoke(Sub()
+                                       If f.IsDisposed Then Return
+                                       If Not f.Created Then f.CreateControl()
+                                       f.WindowState = FormWindowState.Maximized
+                                       AggiornaSchede()
+                                   End Sub)
+        End Sub
+
+        Private Sub Rimosso(sender As Object, e As ControlEventArgs) Handles _Client.ControlRemoved
+            AggiornaSchede()
+        End Sub
+
+        ''' <summary>One tab a document, captioned with its title; a click brings that document to the front.</summary>
+        Private Sub AggiornaSchede()
+            Schede.Items.Clear()
+            For Each f In _MdiParent.MdiChildren
+                Dim t As New ToolStripButton(f.Text) With {.Checked = f Is _MdiParent.ActiveMdiChild}
+                AddHandler t.Click, Sub() f.Activate()
+                Schede.Items.Add(t)
+            Next
+            Schede.Visible = Schede.Items.Count > 0
         End Sub
         Public Property MenuManager As Object
         Public Property View As Views.BaseView
@@ -58,7 +92,12 @@ Namespace Global.DevExpress.XtraBars.Docking2010
         End Sub
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
         End Sub
+        ''' <summary>The tabs go between the main window's bars and its documents.</summary>
         Public Sub EndInit() Implements ISupportInitialize.EndInit
+            _Client = _MdiParent.Controls.OfType(Of MdiClient)().First()
+            _MdiParent.Controls.Add(Schede)
+            Schede.BringToFront()
+            _Client.BringToFront()
         End Sub
     End Class
 End Namespace

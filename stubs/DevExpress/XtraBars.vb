@@ -159,6 +159,7 @@ Namespace Global.DevExpress.XtraBars
 
         Protected Overridable Sub Aggiorna(v As ToolStripItem)
             v.Available = _visibility = BarItemVisibility.Always OrElse _visibility = BarItemVisibility.OnlyInRuntime
+            If v.Owner IsNot Nothing Then v.Owner.PerformLayout()
             If TypeOf v Is ToolStripSeparator Then Return
             v.Enabled = _enabled
             If TypeOf v Is ToolStripControlHost Then Return

@@ -89,8 +89,16 @@ Namespace Global.DevExpress.XtraEditors
 
     Public Class XtraForm
         Inherits Form
+        Private _caricato As Boolean
         Public ReadOnly Property LookAndFeel As New UserLookAndFeel
         Public ReadOnly Property Appearance As New AppearanceObject
+
+        ''' <summary>Load is raised once, as on .NET; Mono raises it again when a form is created anew (see DocumentManager).</summary>
+        Protected Overrides Sub OnLoad(e As EventArgs)
+            If _caricato Then Return
+            _caricato = True
+            MyBase.OnLoad(e)
+        End Sub
     End Class
 
     ''' <summary>The Properties of the editors: what the editor shows is applied by the editor on every change.</summary>

@@ -1,0 +1,64 @@
+Imports TemplateBuilderN4
+
+''' <summary>
+''' Main window with package windows (issue 12): the translation buttons after Open, the pages of a second
+''' package window, the tabs that bring a package window to the front, and Save Translations of that window.
+''' </summary>
+Public Class FinestreTests
+
+    Private Shared Function Apri() As FTemplate
+        Dim P = Path.Combine(Path.GetTempPath, "finestre_" & Guid.NewGuid.ToString("N") & ".nios4")
+        CreaPacchettoTests.PacchettoDiProva(P)
+        Dim F = CreaPacchettoTests.Apri(P)
+        Attendi()
+        Return F
+    End Function
+
+    <Fact>
+    Public Sub DopoApriIBottoniDelleTraduzioniHannoPosto()
+        UI(Sub() MMain.FM.ListaForm.ToList.ForEach(Sub(F) F.Close()))
+        Assert.False(UI(Function() MMain.FM.BarButtonItem4.Voci(0).Available))
+        Apri()
+        For Each B In {MMain.FM.BarButtonItem4, MMain.FM.BarButtonItem5}
+            Assert.True(UI(Function() B.Voci(0).Visible))
+            Assert.True(UI(Function() B.Voci(0).Bounds.Width > 0 AndAlso B.Voci(0).Bounds.Height > 0))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub DueFinestreSiScelgonoDalleSchedeESalvaQuellaDavanti()
+        Dim A = Apri()
+        UI(Sub() A.WindowState = FormWindowState.Maximized)
+        Dim B = Apri()
+        ' Every page of the second window is made when it is chosen.
+        For Each Pagina In {B.XtraTabPage4, B.XtraTabPage5, B.XtraTabPage1}
+            UI(Sub() B.XtraTabControl1.SelectedTabPage = Pagina)
+            Attendi()
+            Assert.True(UI(Function() Pagina.Created AndAlso Pagina.Visible))
+        Next
+        Assert.True(UI(Function() B.GridControl1.Created))
+
+        ' One tab for each package window; a tab brings its window to the front.
+        Dim Schede = UI(Function() MMain.FM.DocumentManager1.Schede.Items.Cast(Of ToolStripItem).ToList)
+        Assert.Equal(UI(Function() MMain.FM.MdiChildren.Length), Schede.Count)
+        Assert.True(UI(Function() CType(Schede.Single(Function(S) S.Text = B.Text), ToolStripButton).Checked))
+        UI(Sub() Schede.Single(Function(S) S.Text = A.Text).PerformClick())
+        Attendi()
+        Assert.Same(A, UI(Function() MMain.FM.ActiveMdiChild))
+
+        ' Save Translations saves the window in front.
+        Dim L = "F" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        UI(Sub()
+               MMain.NT.EseguiSQL("INSERT INTO languages([language]) VALUES ('" & L & "')")
+               For Each F In {A, B}
+                   MMain.CaricaLingua(F)
+                   F.ComboBoxEdit1.SelectedIndex = F.ComboBoxEdit1.Properties.Items.IndexOf(L)
+                   Dim h = Enumerable.Range(0, F.GridView1.RowCount).First(Function(i) F.GridView1.GetDataRow(i)("termine").ToString = "Orders")
+                   F.GridView1.SetRowCellValue(h, F.GridView1.Columns.ColumnByFieldName("traduzione"), If(F Is A, "Ordini A", "Ordini B"))
+               Next
+           End Sub)
+        UI(Sub() MMain.FM.BarButtonItem4.PerformClick())
+        Dim Db = UI(Function() MMain.NT.Tabella("SELECT * FROM translations WHERE [language]='" & L & "'"))
+        Assert.Equal({"Ordini A"}, Db.Rows.Cast(Of DataRow).Select(Function(R) R("translation").ToString).ToArray)
+    End Sub
+End Class
