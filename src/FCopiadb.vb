@@ -219,6 +219,8 @@ Public Class FCopiadb
                     t.Add("tyfrom", trow("tipofrom"))
                     t.Add("tto", trow("tabellato"))
                     t.Add("cto", trow("campoto"))
+                    t.Add("tyto", trow("tipoto"))
+                    t.Add("trovato", trow("trovato"))
                     tstr.Add(t)
                 End If
             Next
@@ -231,7 +233,7 @@ Public Class FCopiadb
             If (fdlg.FileName = "" Or result <> Windows.Forms.DialogResult.OK) Then
                 Exit Sub
             End If
-            ' The file holds "from", "to" and "str", a list of {tfrom, cfrom, tyfrom, tto, cto}.
+            ' The file holds "from", "to" and "str", a list of {tfrom, cfrom, tyfrom, tto, cto, tyto, trovato}.
             System.IO.File.WriteAllText(fdlg.FileName, Newtonsoft.Json.JsonConvert.SerializeObject(datisalva))
             FM.VisualizzaConferma("Salvataggio eseguito")
         Catch ex As Exception
@@ -252,6 +254,8 @@ Public Class FCopiadb
             Dim datisalva As Dictionary(Of String, Object) = Newtonsoft.Json.JsonConvert.DeserializeObject(Of Dictionary(Of String, Object))(System.IO.File.ReadAllText(fdlg.FileName))
             ButtonEdit1.Text = datisalva.Item("from")
             ButtonEdit2.Text = datisalva.Item("to")
+            ' Opens the two databases and lists their tables, which Start walks; the rows then come from the file.
+            AnalizzaDatabase()
             tabella.Rows.Clear()
             ' The dictionary values are typed Object, so each "str" item comes back as a JObject.
             For Each trow As Newtonsoft.Json.Linq.JObject In datisalva.Item("str")
@@ -261,6 +265,8 @@ Public Class FCopiadb
                 t("tipofrom") = CInt(trow("tyfrom"))
                 t("tabellato") = trow("tto").ToString
                 t("campoto") = trow("cto").ToString
+                t("tipoto") = CInt(trow("tyto"))
+                t("trovato") = trow("trovato").ToString
                 tabella.Rows.Add(t)
             Next
             GridControl3.DataSource = tabella

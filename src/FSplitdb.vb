@@ -380,6 +380,7 @@ Friend Class FSplitdb
                 Dim TView As DataTable = Gridcontrol3.DataSource
 
                 Dim ListaTabelleConTipo As New Dictionary(Of String, String)
+                Dim TabelleCreate As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
                 Dim AssativeModus As Boolean = False
 
                 For Each ROW As DataRow In TView.Rows
@@ -427,6 +428,7 @@ Friend Class FSplitdb
                             VisualizzaErrore(Errore.MessaggioErrore)
                             Exit Sub
                         End If
+                        TabelleCreate.Add(tabella)
 
                         'se esistono sotto-tabelle (madre/figlio) le estraggo
                         Dim subtables As List(Of Object()) = EstraiSottoTabelle(tabella)
@@ -520,6 +522,11 @@ Friend Class FSplitdb
                 'Copio le tabelle   (per evitare errori di dipendenze seguo l'ordine della chiavi del dictionary)
 
                 For Each Tabella_fromD As String In Table_included
+                    ' A child or additional table left unticked is created now: its rows are dragged along with their parents.
+                    If Not TabelleCreate.Contains(Tabella_fromD) AndAlso Not CreaTabella(NT.Tabella("SELECT * FROM " & Tabella_fromD, CNN), Tabella_fromD) Then
+                        VisualizzaErrore(Errore.MessaggioErrore)
+                        Exit Sub
+                    End If
                     If Not CopiaDati(Tabella_fromD, Dati(Tabella_fromD)) Then
                         VisualizzaErrore(Errore.MessaggioErrore)
                         Exit Sub

@@ -123,6 +123,19 @@ INSERT INTO note VALUES (1,'x');
     End Sub
 
     <Fact>
+    Public Sub LeTabelleFiglieEAggiuntiveNonSpuntateSeguonoLeRigheEstratte()
+        Dim D = Db(), Nuovo = Path.Combine(Cartella, "estratto_figli.mdb")
+        Dim F = Strumento(Of FSplitdb)(8, D)
+        UI(Sub() CType(F.Gridcontrol3.DataSource, DataTable).Select("nometabella<>'clienti'").ToList.ForEach(Sub(R) R("seleziona") = False))
+        Risposte.Enqueue(Nuovo)
+        UI(Sub() F.BarButtonItem1.PerformClick())
+        Assert.Equal("Extract db terminated", UI(Function() F.Label1.Text))
+        Assert.Equal("c1 / r1 / st1 / t1 t2 / f1 f2 / s1 / l1", Sql(Nuovo, "SELECT group_concat(gguid,' ') FROM clienti; SELECT group_concat(gguid,' ') FROM righe; SELECT group_concat(gguid,' ') FROM stati; " &
+                     "SELECT group_concat(gguid,' ') FROM so_tables; SELECT group_concat(gguid,' ') FROM so_fields; SELECT gguid FROM so_settings; SELECT gguid FROM lo_log;"))
+        UI(Sub() F.Close())
+    End Sub
+
+    <Fact>
     Public Sub EstraeUnaQueryInUnPacchetto()
         Dim D = Db(), Pacchetto = Path.Combine(Cartella, "estratto.nios4")
         Dim F = Strumento(Of FEstraiDati)(11, D)
@@ -203,18 +216,28 @@ INSERT INTO clienti (gguid) VALUES ('old');", "")
         Assert.Equal({"gguid>gguid:same", "tid>tid:same", "nome>nome:same", "eta>eta:different", "nascita>nascita:same", "attivo>attivo:same", "foto>foto:same", ">extra:no matches"}, Analisi())
         Risposte.Enqueue(Struttura)
         UI(Sub() F.BarButtonItem2.PerformClick())
-        Risposte.Enqueue("Yes")
-        UI(Sub() F.BarButtonItem1.PerformClick())
-        Assert.Equal("Copia eseguita", UI(Function() MMain.FM.Label1.Text))
-        Assert.Equal("c1|Rossi O'Neil||1|0102030405|1980-05-06 00:00:00 / c2|Bianchi||0||", Sql(B, "SELECT gguid, nome, eta, attivo, hex(foto), nascita FROM clienti ORDER BY gguid;"))
-        ' so_ rows replaced by key; those of a table or field the destination lacks are not copied.
-        Assert.Equal("tb2|altra|{} / t1|clienti|{""additionals_tables"":[""stati""]} / fb2|extra / f2|nome / fo1",
-                     Sql(B, "SELECT gguid, tablename, param FROM so_tables; SELECT gguid, fieldname FROM so_fields; SELECT gguid FROM so_forms;"))
-        ' The saved structure loads back.
+        Dim Copia = Sub(W As FCopiadb)
+                        Risposte.Enqueue("Yes")
+                        UI(Sub() W.BarButtonItem1.PerformClick())
+                        Assert.Equal("Copia eseguita", UI(Function() MMain.FM.Label1.Text))
+                        Assert.Equal("c1|Rossi O'Neil||1|0102030405|1980-05-06 00:00:00 / c2|Bianchi||0||", Sql(B, "SELECT gguid, nome, eta, attivo, hex(foto), nascita FROM clienti ORDER BY gguid;"))
+                        ' so_ rows replaced by key; those of a table or field the destination lacks are not copied.
+                        Assert.Equal("tb2|altra|{} / t1|clienti|{""additionals_tables"":[""stati""]} / fb2|extra / f2|nome / fo1",
+                                     Sql(B, "SELECT gguid, tablename, param FROM so_tables; SELECT gguid, fieldname FROM so_fields; SELECT gguid FROM so_forms;"))
+                        Sql(B, "DELETE FROM clienti; INSERT INTO clienti (gguid) VALUES ('old');")
+                    End Sub
+        Copia(F)
+        ' The saved structure loads back as the analysis left it, and Start copies with it, in this window and in a new one.
         UI(Sub() CType(F.GridControl3.DataSource, DataTable).Rows.Clear())
         Risposte.Enqueue(Struttura)
         UI(Sub() F.BarButtonItem3.PerformClick())
-        Assert.Equal({"gguid>gguid:", "tid>tid:", "nome>nome:", "eta>eta:", "nascita>nascita:", "attivo>attivo:", "foto>foto:", ">extra:"}, Analisi())
+        Assert.Equal({"gguid>gguid:same", "tid>tid:same", "nome>nome:same", "eta>eta:different", "nascita>nascita:same", "attivo>attivo:same", "foto>foto:same", ">extra:no matches"}, Analisi())
+        Copia(F)
+        Dim G = Strumento(Of FCopiadb)(12)
+        Risposte.Enqueue(Struttura)
+        UI(Sub() G.BarButtonItem3.PerformClick())
+        Copia(G)
+        UI(Sub() G.Close())
         ' The same file as source and destination is refused.
         Premi(F.ButtonEdit2, A)
         Assert.Equal("Stesso database", UI(Function() MMain.FM.Label1.Text))
