@@ -47,12 +47,11 @@ Public Class FinestreTests
         Assert.Same(A, UI(Function() MMain.FM.ActiveMdiChild))
 
         ' Save Translations saves the window in front.
-        Dim L = "F" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Dim L = TraduzioniTests.Lingua(A)
         UI(Sub()
-               MMain.NT.EseguiSQL("INSERT INTO languages([language]) VALUES ('" & L & "')")
+               MMain.CaricaLingua(B)
+               B.ComboBoxEdit1.SelectedIndex = B.ComboBoxEdit1.Properties.Items.IndexOf(L)
                For Each F In {A, B}
-                   MMain.CaricaLingua(F)
-                   F.ComboBoxEdit1.SelectedIndex = F.ComboBoxEdit1.Properties.Items.IndexOf(L)
                    Dim h = Enumerable.Range(0, F.GridView1.RowCount).First(Function(i) F.GridView1.GetDataRow(i)("termine").ToString = "Orders")
                    F.GridView1.SetRowCellValue(h, F.GridView1.Columns.ColumnByFieldName("traduzione"), If(F Is A, "Ordini A", "Ordini B"))
                Next

@@ -18,7 +18,7 @@ Public Class TraduzioniTests
     End Function
 
     ''' <summary>A new language with the given translations, listed in the window and chosen there.</summary>
-    Private Shared Function Lingua(F As FTemplate, ParamArray Coppie As String()) As String
+    Friend Shared Function Lingua(F As FTemplate, ParamArray Coppie As String()) As String
         Dim L = "L" & Guid.NewGuid.ToString("N").Substring(0, 8)
         UI(Sub()
                MMain.NT.EseguiSQL("INSERT INTO languages([language]) VALUES ('" & L & "')")
