@@ -1,8 +1,8 @@
 Imports TemplateBuilderN4
 
 ''' <summary>
-''' Main window with package windows (issue 12): the translation buttons after Open, the pages of a second
-''' package window, the tabs that bring a package window to the front, and Save Translations of that window.
+''' Main window with package windows (issues 12, 16): the translation buttons after Open, the pages and the keys of
+''' a second package window, the tabs that bring a package window to the front, and Save Translations of that window.
 ''' </summary>
 Public Class FinestreTests
 
@@ -30,6 +30,16 @@ Public Class FinestreTests
         Dim A = Apri()
         UI(Sub() A.WindowState = FormWindowState.Maximized)
         Dim B = Apri()
+        ' A click into a print block of the new window gives it the keys, with no tab clicked first.
+        UI(Sub() B.XtraTabControl1.SelectedTabPage = B.XtraTabPage10)
+        UI(Sub() B.AccordionControl1.PerformClick(B.AccordionControl1.Elements(0)))
+        Attendi()
+        Dim Blocco = UI(Function() B.Blocchi(0).Testo)
+        Dim Messaggio = GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        For Each Tasto In {&H201, &H202} ' WM_LBUTTONDOWN, WM_LBUTTONUP
+            UI(Sub() Messaggio.Invoke(Blocco, {Message.Create(Blocco.Handle, Tasto, IntPtr.Zero, New IntPtr(&HA000A))}))
+        Next
+        Assert.True(UI(Function() Blocco.Focused))
         ' Every page of the second window is made when it is chosen.
         For Each Pagina In {B.XtraTabPage4, B.XtraTabPage5, B.XtraTabPage1}
             UI(Sub() B.XtraTabControl1.SelectedTabPage = Pagina)

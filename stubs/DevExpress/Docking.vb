@@ -56,7 +56,8 @@ Namespace Global.DevExpress.XtraBars.Docking2010
 
         ''' <summary>
         ''' A form shown before it became an MDI child gets a new window from Mono, which leaves it not Created, so the
-        ''' controls it had hidden (its other tab pages) would never be made: it is created again once that is over.
+        ''' controls it had hidden (its other tab pages) would never be made: it is created again once that is over, and
+        ''' activated, so that the keys go to it and not to the window Mono left behind.
         ''' </summary>
         Private Sub Aggiunto(sender As Object, e As ControlEventArgs) Handles _Client.ControlAdded
             Dim f = CType(e.Control, Form)
@@ -64,6 +65,7 @@ Namespace Global.DevExpress.XtraBars.Docking2010
                                        If f.IsDisposed Then Return
                                        If Not f.Created Then f.CreateControl()
                                        f.WindowState = FormWindowState.Maximized
+                                       f.Activate()
                                        AggiornaSchede()
                                    End Sub)
         End Sub
