@@ -256,6 +256,7 @@ Public Class FCopiadb
             ButtonEdit2.Text = datisalva.Item("to")
             ' Opens the two databases and lists their tables, which Start walks; the rows then come from the file.
             AnalizzaDatabase()
+            Dim analisi As DataTable = tabella.Copy()
             tabella.Rows.Clear()
             ' The dictionary values are typed Object, so each "str" item comes back as a JObject.
             For Each trow As Newtonsoft.Json.Linq.JObject In datisalva.Item("str")
@@ -265,8 +266,10 @@ Public Class FCopiadb
                 t("tipofrom") = CInt(trow("tyfrom"))
                 t("tabellato") = trow("tto").ToString
                 t("campoto") = trow("cto").ToString
-                t("tipoto") = CInt(trow("tyto"))
-                t("trovato") = trow("trovato").ToString
+                ' A file saved as {tfrom, cfrom, tyfrom, tto, cto} takes the type and status that the analysis gives the row.
+                Dim a As DataRow = analisi.Rows.Cast(Of DataRow).FirstOrDefault(Function(r) r("tabellafrom") = t("tabellafrom") AndAlso r("campofrom") = t("campofrom") AndAlso r("tabellato") = t("tabellato") AndAlso r("campoto") = t("campoto"))
+                t("tipoto") = If(trow("tyto") Is Nothing, a("tipoto"), CInt(trow("tyto")))
+                t("trovato") = If(trow("trovato") Is Nothing, a("trovato"), trow("trovato").ToString)
                 tabella.Rows.Add(t)
             Next
             GridControl3.DataSource = tabella
