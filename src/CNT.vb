@@ -103,7 +103,7 @@ Class CNT
             If IsNothing(CON) Then CON = CN
             Dim CMD As OleDbCommand = CON.CreateCommand
             CMD.CommandText = StringaSQL
-            Dim Cont As Integer = CMD.ExecuteReader().RecordsAffected()
+            Dim Cont As Integer = CMD.ExecuteNonQuery()
         Catch ex As Exception
             Errore.CodiceErrore = "1"
             Errore.MessaggioErrore = ex.Message
@@ -155,7 +155,7 @@ Class CNT
             End If
             A = A - 1
         Loop
-        Percorso(3) = Mid(Percorso(1), A + 1)
+        Percorso(3) = If(A > 0, Mid(Percorso(1), A + 1), "")
 
         If A > 0 Then
             Percorso(4) = Left(Percorso(1), A - 1)
@@ -167,7 +167,7 @@ Class CNT
         x.EstensioneFile = Percorso(3)
         x.NomeFile = Percorso(4)
         x.PercorsoFile = Percorso(2)
-        x.NomeFileCompleto = (x.NomeFile & "." & x.EstensioneFile)
+        x.NomeFileCompleto = If(x.EstensioneFile = "", x.NomeFile, x.NomeFile & "." & x.EstensioneFile)
         Return x
     End Function
 
@@ -255,7 +255,7 @@ Class CNT
         Me.RimpiazzaCaratteri.Add("<", "")
         Me.RimpiazzaCaratteri.Add("=", "")
         Me.RimpiazzaCaratteri.Add(">", "")
-        Me.RimpiazzaCaratteri.Add("? ", "")
+        Me.RimpiazzaCaratteri.Add("?", "")
         Me.RimpiazzaCaratteri.Add("@", "")
         Me.RimpiazzaCaratteri.Add("[", "")
         Me.RimpiazzaCaratteri.Add("\", "")
@@ -517,7 +517,7 @@ Class CNT
                 If IsDBNull(ValoreCampo) Then ValoreCampo = 0
                 Return Replace(ValoreCampo.ToString, ",", ".")
             Case "System.Boolean"
-                If ValoreCampo = True Then
+                If Not IsDBNull(ValoreCampo) AndAlso ValoreCampo = True Then
                     Return "1"
                 Else
                     Return "0"
@@ -553,7 +553,7 @@ Class CNT
                     Dim CMD As OleDbCommand = CN.CreateCommand
                     CMD.CommandText = "INSERT INTO " & NomeTabella & "(gguid,utc,tidc) VALUES ('" & GGUID & "',?," & NT.NTID() & ")"
                     CMD.Parameters.AddWithValue("?", If(Username, ""))
-                    Dim Cont As Integer = CMD.ExecuteReader().RecordsAffected()
+                    Dim Cont As Integer = CMD.ExecuteNonQuery()
                 Catch ex As Exception
                     Errore.CodiceErrore = "E152"
                     Errore.MessaggioErrore = ex.Message
@@ -608,7 +608,7 @@ Class CNT
                     For Each Valore As Object In Valori
                         CMD.Parameters.AddWithValue("?", Valore)
                     Next
-                    Dim Cont As Integer = CMD.ExecuteReader().RecordsAffected()
+                    Dim Cont As Integer = CMD.ExecuteNonQuery()
 
                 Catch ex As Exception
                     Errore.CodiceErrore = "E152"

@@ -36,6 +36,8 @@ Class FAddons
             End If
 
             Dim seedAggiunti As New List(Of String)
+            ' The list is shown anew on every download.
+            AccordionControl1.Elements.Clear()
 
             For Each n As JObject In CType(dati("addons"), IEnumerable)
                 Dim seed As String = n("seed").ToString()
@@ -47,6 +49,7 @@ Class FAddons
                 If Not seedAggiunti.Contains(seed) Then
                     Dim elemento As AccordionControlElement = AccordionControl1.Elements.Add()
                     elemento.Style = ElementStyle.Item
+                    elemento.Text = nome
                     elemento.Appearance.Normal.Font = New Font("Calibri", 11.0!, FontStyle.Bold)
                     elemento.Appearance.Hovered.Font = New Font("Calibri", 11.0!, FontStyle.Bold)
                     elemento.Appearance.Pressed.Font = New Font("Calibri", 11.0!, FontStyle.Bold)

@@ -125,9 +125,11 @@ Friend Class FCompattaDB
             Me.Cursor = Cursors.Default
             If NewFileDb <> "" Then
                 ' Restores the original from the copy only when the compacted file was never
-                ' created.
+                ' created; the original moved aside as .old is then removed, so the next
+                ' compaction can move it aside again.
                 If IO.File.Exists(ButtonEdit1.Text) = False Then
                     IO.File.Copy(NewFileDb, ButtonEdit1.Text)
+                    IO.File.Delete(IO.Path.ChangeExtension(ButtonEdit1.Text, ".old"))
                 End If
                 IO.File.Delete(NewFileDb)
             End If

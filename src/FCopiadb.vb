@@ -119,6 +119,8 @@ Public Class FCopiadb
                 FM.VisualizzaErrore("Stesso database")
                 Exit Sub
             End If
+            If Not IsNothing(CNA) Then CNA.Close()
+            If Not IsNothing(CNB) Then CNB.Close()
             CNA = New OleDbConnection
             CNA.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & ButtonEdit1.Text & ";Persist Security Info=False;Jet OLEDB:Database Password=YOUR_DB_PASSWORD"
             CNA.Open()
@@ -405,7 +407,8 @@ Public Class FCopiadb
                     If U = "info" Then
                         okins = False
                     End If
-                    If okins Then
+                    ' A table with no "same" column has nothing to insert.
+                    If okins And tc.Count > 0 Then
                         Try
                             ' Drops the trailing comma of both lists. "INSERT INTO T([a],[b],"
                             ' with ") VALUES ('x',1," becomes "INSERT INTO T([a],[b]) VALUES
@@ -417,11 +420,12 @@ Public Class FCopiadb
                                 parm.Value = j(1)
                                 cmd.Parameters.Add(parm)
                             Next
-                            ' Any failure of a single insert, including a statement with no
-                            ' matched column, is dropped by the inner Catch. The copy goes on with
-                            ' the next row and reports nothing.
+                            ' The first failed insert stops the copy and is reported, as a failed
+                            ' DELETE does.
                             cmd.ExecuteNonQuery()
                         Catch ex As Exception
+                            FM.VisualizzaErrore(ex.Message)
+                            Exit Sub
                         End Try
                     End If
                 Next

@@ -89,6 +89,7 @@ Class FFusioneDB
 
         'apro connessione
         Try
+            If Not IsNothing(CNA) Then CNA.Close()
             CNA = New OleDbConnection
             CNA.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + ButtonEdit1.Text + ";Persist Security Info=False;Jet OLEDB:Database Password=YOUR_DB_PASSWORD"
             CNA.Open()
@@ -106,10 +107,10 @@ Class FFusioneDB
                 nometabella = LCase(schema.Rows(Serpico1).Item("TABLE_NAME").ToString)
 
                 Dim tabella As DataTable
-                tabella = MMain.NT.Tabella("SELECT * FROM " & nometabella, CNA)
+                tabella = MMain.NT.Tabella("SELECT * FROM [" & nometabella & "]", CNA)
                 ' Only tables with both gguid and tid can be merged, because rows are matched on
                 ' gguid and ranked on tid. Names starting with so_ or lo_ are left out.
-                If tabella.Columns.Contains("gguid") And tabella.Columns.Contains("tid") Then
+                If Not IsNothing(tabella) AndAlso tabella.Columns.Contains("gguid") And tabella.Columns.Contains("tid") Then
                     If Mid(nometabella, 1, 3) <> "so_" And Mid(nometabella, 1, 3) <> "lo_" Then
                         Dim nr As DataRow = serpicoCA.NewRow
                         nr.Item("seleziona") = True
@@ -145,6 +146,7 @@ Class FFusioneDB
 
         'apro connessione
         Try
+            If Not IsNothing(CNB) Then CNB.Close()
             CNB = New OleDbConnection
             CNB.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + ButtonEdit2.Text + ";Persist Security Info=False;Jet OLEDB:Database Password=YOUR_DB_PASSWORD"
             CNB.Open()
@@ -241,9 +243,11 @@ Class FFusioneDB
             ' Cleared so that tables from an earlier run are not merged again.
             copia.Clear()
             'apro connessione database
+            If Not IsNothing(CNA) Then CNA.Close()
             CNA = New OleDbConnection
             CNA.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + ButtonEdit1.Text + ";Persist Security Info=False;Jet OLEDB:Database Password=YOUR_DB_PASSWORD"
             CNA.Open()
+            If Not IsNothing(CNB) Then CNB.Close()
             CNB = New OleDbConnection
             CNB.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + ButtonEdit2.Text + ";Persist Security Info=False;Jet OLEDB:Database Password=YOUR_DB_PASSWORD"
             CNB.Open()
@@ -274,8 +278,8 @@ Class FFusioneDB
             For Each chiave As String In listchiavi
                 ' Only the Columns of these results are read, so the filter just keeps the fetch
                 ' small.
-                tabellea = MMain.NT.Tabella("SELECT * FROM " & chiave & " WHERE gguid='X'", CNA)
-                tabelleb = MMain.NT.Tabella("SELECT * FROM " & chiave & " WHERE gguid='X'", CNB)
+                tabellea = MMain.NT.Tabella("SELECT * FROM [" & chiave & "] WHERE gguid='X'", CNA)
+                tabelleb = MMain.NT.Tabella("SELECT * FROM [" & chiave & "] WHERE gguid='X'", CNB)
 
 
                 'copio campi
@@ -297,8 +301,8 @@ Class FFusioneDB
 
             'copio righe dalla prima tabella 
             For Each chiave1 As String In listchiavi
-                tabellea = MMain.NT.Tabella("SELECT * FROM " & chiave1, CNA)
-                tabelleb = MMain.NT.Tabella("SELECT * FROM " & chiave1, CNB)
+                tabellea = MMain.NT.Tabella("SELECT * FROM [" & chiave1 & "]", CNA)
+                tabelleb = MMain.NT.Tabella("SELECT * FROM [" & chiave1 & "]", CNB)
                 tabelleb.TableName = chiave1
                 Dim ok As Boolean = False
                 Dim okdata As Boolean = False
@@ -355,11 +359,12 @@ Class FFusioneDB
         End Try
     End Sub
     Private Sub AggiornaRiga(ByVal Riga As DataRow, ByVal Tabella As DataTable)
-        ' Every target column except gguid is written from the source row. If the source lacks any
-        ' target column, Riga.Item throws and the whole merge stops in Procedi's catch.
-        Dim sql As String = "UPDATE " & Tabella.TableName & " SET "
+        ' Every target column except gguid that copia lists for the table (same name and type in
+        ' the source) is written from the source row; the others keep their value.
+        Dim sql As String = "UPDATE [" & Tabella.TableName & "] SET "
         Dim cmd As New OleDbCommand("", CNB)
         For Each colonna As DataColumn In Tabella.Columns
+            If Not copia(Tabella.TableName).ContainsKey(colonna.ColumnName) Then Continue For
             If LCase(colonna.ColumnName) <> "gguid" And colonna.DataType Is GetType(Byte()) Then
                 ' A blob has no SQL literal: it goes as a parameter, bound by position.
                 sql += colonna.ColumnName & "=?,"
@@ -377,7 +382,7 @@ Class FFusioneDB
     End Sub
 
     Private Sub AggiungiRigaNuova(ByVal GGUID As String, ByVal TID As Double, ByVal Tabella As DataTable)
-        Dim sql As String = "INSERT INTO " & Tabella.TableName & "(gguid,tid,"
+        Dim sql As String = "INSERT INTO [" & Tabella.TableName & "](gguid,tid,"
         Dim values As String = " VALUES ('" & Replace(GGUID, "'", "''") & "'," & TID.ToString & ","
 
         For Each colonna As DataColumn In Tabella.Columns

@@ -98,8 +98,8 @@ Class FMain
 
             ListaForm.Add(nf)
 
-            ' Opening a package makes Save Translations and Add Language visible.
-            BarButtonItem4.Visibility = BarItemVisibility.Always
+            ' Opening a package makes Add Language visible, and Save Translations for a super user.
+            If SuperUtente Then BarButtonItem4.Visibility = BarItemVisibility.Always
             BarButtonItem5.Visibility = BarItemVisibility.Always
 
             nf.XtraTabControl1.SelectedTabPage = nf.XtraTabPage1
@@ -147,7 +147,8 @@ Class FMain
             ' including an empty file, throws an exception that the Catch below handles.
             If File.Exists(PercorsoProgramma & "data\tiddata.txt") Then tiddata = File.ReadAllText(PercorsoProgramma & "data\tiddata.txt")
 
-            If Sincro.Synchronize("sync@vendor.example", "<SYNC_DATABASE>", "<SYNC_PASSWORD>", CN, tiddata) Then
+            ' The sync account comes from data\data.json (SYNCUSER, SYNCDATABASE, SYNCPASSWORD).
+            If Sincro.Synchronize(Settaggi("SYNCUSER"), Settaggi("SYNCDATABASE"), Settaggi("SYNCPASSWORD"), CN, tiddata) Then
 
                 ' tiddata is written back only after a successful synchronization, so a failed run
                 ' keeps the previous value.
@@ -284,14 +285,14 @@ Class FMain
                         'Verifichiamo se già esiste
                         If dr("gguid") <> "" Then
                             'Facciamo l'UPDATE
-                            If Sincro.DB.SetSQL("UPDATE translations SET [word]='" & NT.CONVAP(dr("termine")) & "',[translation]='" & NT.CONVAP(dr("traduzione")) & "',tid=" & NT.NTID.ToString & " WHERE gguid='" & NT.CONVAP(dr("gguid")) & "'", CN, False) = False Then
+                            If Sincro.DB.SetSQL("UPDATE translations SET [word]='" & NT.CONVAP(dr("termine")) & "',[translation]='" & NT.CONVAP(NT.CheckStringDBNull(dr("traduzione"))) & "',tid=" & NT.NTID.ToString & " WHERE gguid='" & NT.CONVAP(dr("gguid")) & "'", CN, False) = False Then
                                 VisualizzaErrore(Sincro.DB.ErrorN.ErrorMessage)
                                 Exit Sub
                             End If
                         Else
                             'Facciamo l'INSERT
                             Dim gguidT As String = Guid.NewGuid.ToString
-                            If Sincro.DB.SetSQL("INSERT INTO translations (id,word,[language],[translation],GGUID,TID) VALUES(0,'" & NT.CONVAP(dr("termine")) & "','" & NT.CONVAP(Lingua) & "','" & NT.CONVAP(dr("traduzione")) & "','" & gguidT & "'," & NT.NTID.ToString & ")", CN, False) = False Then
+                            If Sincro.DB.SetSQL("INSERT INTO translations (id,word,[language],[translation],GGUID,TID) VALUES(0,'" & NT.CONVAP(dr("termine")) & "','" & NT.CONVAP(Lingua) & "','" & NT.CONVAP(NT.CheckStringDBNull(dr("traduzione"))) & "','" & gguidT & "'," & NT.NTID.ToString & ")", CN, False) = False Then
                                 VisualizzaErrore(Sincro.DB.ErrorN.ErrorMessage)
                                 Exit Sub
                             End If
@@ -383,7 +384,7 @@ Class FMain
 
             ListaForm.Add(nf)
 
-            BarButtonItem4.Visibility = BarItemVisibility.Always
+            If SuperUtente Then BarButtonItem4.Visibility = BarItemVisibility.Always
             BarButtonItem5.Visibility = BarItemVisibility.Always
 
             ' The path is cleared so later Load events do not open the package again.

@@ -540,6 +540,9 @@ Friend Class FSplitdb
 
         Catch ex As Exception
             VisualizzaErrore(ex.Message)
+        Finally
+            ' The new database is released whichever way the export ends.
+            If Not IsNothing(CNA) Then CNA.Close()
         End Try
 
     End Sub

@@ -661,7 +661,7 @@ Partial Friend Class FTemplate
             Dim dr = GridView1.GetDataRow(e.RowHandle)
             If Not IsNothing(dr) Then
                 ' Rows that already have a translation are tinted so untranslated rows stand out.
-                If dr("traduzione") <> "" Then
+                If NT.CheckStringDBNull(dr("traduzione")) <> "" Then
                     e.Appearance.BackColor = Color.MistyRose
                 End If
             End If
@@ -676,7 +676,7 @@ Partial Friend Class FTemplate
     Private Sub GridView1_CellValueChanged(sender As Object, e As CellValueChangedEventArgs) Handles GridView1.CellValueChanged
         Dim dr = GridView1.GetDataRow(e.RowHandle)
         dr("nn") = 1
-        If dr("traduzione") <> "" Then
+        If NT.CheckStringDBNull(dr("traduzione")) <> "" Then
             ' Begin/EndDataUpdate wrap the loop so the grid refreshes once instead of once per
             ' changed row.
             GridView1.BeginDataUpdate()
@@ -684,7 +684,7 @@ Partial Friend Class FTemplate
             For Each drx As DataRow In dt.Rows
                 If drx.RowState <> DataRowState.Deleted Then
                     If NT.CheckStringDBNull(drx("termine")) <> "" Then
-                        If dr("termine") = drx("termine") Then
+                        If NT.CheckStringDBNull(dr("termine")) = drx("termine") Then
                             drx("traduzione") = dr("traduzione")
                         End If
                     End If

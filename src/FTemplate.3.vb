@@ -281,6 +281,10 @@ Partial Friend Class FTemplate
             If g.ContainsKey("blocchi") Then
 
                 Dim tel As Integer = 0
+                ' Editors the print has no block for stay empty and disabled.
+                For i As Integer = 0 To Blocchi.Count - 1
+                    Blocchi(i).Testo.ResetContents() : Blocchi(i).Testo.Enabled = False
+                Next
                 ' Blocks are matched by position: the n-th entry of "blocchi" loads into
                 ' Blocchi(n), so more entries than editors throws and is reported by the catch.
                 For Each b As JObject In g("blocchi")
@@ -347,6 +351,7 @@ Partial Friend Class FTemplate
 
         Catch ex As Exception
             FM.VisualizzaErrore(ex.Message)
+            Exit Sub
         End Try
         FM.VisualizzaConferma("Print updated")
     End Sub

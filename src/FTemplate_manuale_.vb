@@ -3,6 +3,7 @@ Imports DevExpress.XtraEditors
 Imports System.IO
 Imports System.Text
 Imports System.Xml
+Imports System.Text.RegularExpressions
 Imports Newtonsoft
 Imports Ionic.Zip
 Imports System.Security.Cryptography
@@ -29,11 +30,11 @@ Partial Friend Class FTemplate
             ' like "cat food" is replaced before "cat" can break it up.
             For Each riga As DataRow In MMain.NT.Tabella("SELECT * FROM translations WHERE [language]='" & MMain.NT.CONVAP(ComboBoxEdit1.Text) & "' order by [word] DESC", Nothing).Rows
                 If riga("word") <> "" And riga("translation") <> "" Then
-                    ' Only occurrences followed by a space or a period, or wrapped in double
+                    ' Only whole words followed by a space or a period, or wrapped in double
                     ' quotes, are replaced, so a word at the very end of the text stays
                     ' untranslated.
-                    r = Replace(r, riga("word") & " ", riga("translation") & " ")
-                    r = Replace(r, riga("word") & ".", riga("translation") & ".")
+                    r = Regex.Replace(r, "(?<!\w)" & Regex.Escape(riga("word") & " "), Replace(riga("translation") & " ", "$", "$$"))
+                    r = Regex.Replace(r, "(?<!\w)" & Regex.Escape(riga("word") & "."), Replace(riga("translation") & ".", "$", "$$"))
                     r = Replace(r, " " & riga("word") & " ", " " & riga("translation") & " ")
                     r = Replace(r, """" & riga("word") & """", """" & riga("translation") & """")
                 End If

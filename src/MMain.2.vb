@@ -1457,8 +1457,8 @@ Partial Module MMain
                                                     Dim campo As String = ""
                                                     If a = 1 Then campo = "CDATE"
                                                     If a = 2 Then campo = "CNUMBER"
-                                                    If ciccio1.TryGetValue(campo, Nothing) Then
-                                                        If Not (FormTemplate.CampiFatti.Contains(NPAR(dat(campo)))) And ciccio1(campo).ToString <> "" Then
+                                                    If dat.TryGetValue(campo, Nothing) Then
+                                                        If Not (FormTemplate.CampiFatti.Contains(NPAR(dat(campo)))) And dat(campo).ToString <> "" Then
                                                             Dim riga As DataRow = righe2.NewRow
                                                             riga("tipooggetto") = "Field name ->"
                                                             riga("termine") = NPAR(dat(campo))
@@ -1580,7 +1580,7 @@ Partial Module MMain
                                     Dim diz2 As Dictionary(Of String, Object) = JsonConvert.DeserializeObject(Of Dictionary(Of String, Object))(dict("param").ToString)
                                     If Not IsNothing(diz2) Then
                                         Dim mm As String = ""
-                                        For b = 1 To 7
+                                        For b = 1 To 10
                                             If b = 1 Then mm = "DGROUP"
                                             If b = 2 Then mm = "DSTART"
                                             If b = 3 Then mm = "DEND"
@@ -1625,8 +1625,8 @@ Partial Module MMain
                                                             Dim campo As String = ""
                                                             If a = 1 Then campo = "CDATE"
                                                             If a = 2 Then campo = "CNUMBER"
-                                                            If ciccio1.TryGetValue(campo, Nothing) Then
-                                                                If Not (FormTemplate.CampiFatti.Contains(NPAR(dat(campo)))) And ciccio1(campo).ToString <> "" Then
+                                                            If dat.TryGetValue(campo, Nothing) Then
+                                                                If Not (FormTemplate.CampiFatti.Contains(NPAR(dat(campo)))) And dat(campo).ToString <> "" Then
                                                                     riga = righe2.NewRow
                                                                     riga("tipooggetto") = "Field name ->"
                                                                     riga("termine") = NPAR(dat(campo))

@@ -74,6 +74,7 @@ Partial Module MMain
 
         'Cerco le traduzioni per la lingua selezionata e filtro la tabella quelle dove esiste una traduzione
         Dim ltrans As DataTable = NT.Tabella("SELECT * FROM translations WHERE [language]='" & Replace(Lingua, "'", "''") & "'", Nothing)
+        If IsNothing(ltrans) Then FormTemplate.GridView1.EndDataUpdate() : Exit Sub
 
         For Each r As DataRow In dt.Rows
             If r.RowState <> DataRowState.Deleted Then

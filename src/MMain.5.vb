@@ -33,9 +33,8 @@ Partial Module MMain
             Dim NumImmagine As Integer = 0
             For o As Integer = 0 To TestoFinale.Images.Count - 1
                 Dim Immagine As TXTextControl.Image = CType(TestoFinale.Images(o), TXTextControl.Image)
-                ' Only images whose Name parses as a JSON object are swapped. A name that is not
-                ' valid JSON throws, and the whole call then returns "".
-                If Not IsNothing(JsonConvert.DeserializeObject(Of Dictionary(Of String, Object))(Immagine.Name)) Then
+                ' Only images whose Name holds a JSON object are swapped; other images stay as they are.
+                If InStr(Immagine.Name, "{") > 0 AndAlso Not IsNothing(JsonConvert.DeserializeObject(Of Dictionary(Of String, Object))(Immagine.Name)) Then
                     NumImmagine += 1
                     ' Position, text position and insertion mode are read before the image is
                     ' removed from the collection.
@@ -84,8 +83,8 @@ Partial Module MMain
                             Dim Larghezza As Single = Originale.Size.Width
                             Dim Altezza As Single = Originale.Size.Height
                             ' For example, size 1000 with scaling 50 gives 1000 / 50 * 1.8 = 36.
-                            Larghezza = CSng(Math.Round(Larghezza / Originale.VerticalScaling * 1.8, 0))
-                            Altezza = CSng(Math.Round(Altezza / Originale.HorizontalScaling * 1.8, 0))
+                            Larghezza = CSng(Math.Round(Larghezza / Originale.HorizontalScaling * 1.8, 0))
+                            Altezza = CSng(Math.Round(Altezza / Originale.VerticalScaling * 1.8, 0))
 
                             Dim Tag As String = Trovato.Value
                             ' The src attribute becomes a field attribute holding the image name
@@ -103,7 +102,9 @@ Partial Module MMain
 
             Return Html
         Catch ex As Exception
-            ' Any failure yields "", so callers must treat an empty result as an error.
+            ' Any failure yields "", with the error in Errore, so callers must treat an empty result as an error.
+            Errore.CodiceErrore = "1"
+            Errore.MessaggioErrore = ex.Message
             Return ""
         End Try
     End Function

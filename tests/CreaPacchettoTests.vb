@@ -94,6 +94,12 @@ Public Class CreaPacchettoTests
                    If R("nome") = "orders" AndAlso R("tipopermesso") = "displayable" Then R("valore") = "(admin), Sales"
                Next
                F.AccordionControl1.Elements(0).Tag(1)("stringhesql")(0)("stringasql") = "SELECT id FROM orders"
+               ' An image with a plain name, such as a logo, added to the print's block.
+               Dim T As New TXTextControl.TextControl, D(0) As Byte
+               T.Load(Convert.FromBase64String(F.AccordionControl1.Elements(0).Tag(1)("blocchi")(0)("corpo").ToString), TXTextControl.BinaryStreamType.InternalUnicodeFormat)
+               T.Images.Add(New TXTextControl.Image(New Bitmap(4, 4)) With {.Name = "logo"}, 0)
+               T.Save(D, TXTextControl.BinaryStreamType.InternalUnicodeFormat)
+               F.AccordionControl1.Elements(0).Tag(1)("blocchi")(0)("corpo") = Convert.ToBase64String(D)
                F.AccordionControl2.Elements(0).Tag(1) = "x = 2"
                F.ComboBoxEdit1.SelectedIndex = F.ComboBoxEdit1.Properties.Items.IndexOf("Export test")
            End Sub)
@@ -113,6 +119,7 @@ Public Class CreaPacchettoTests
         Dim Stampa = JObject.Parse(Sync(P, "so_prints")("printwindows").ToString)
         Assert.Equal("SELECT id FROM orders", Stampa("stringhesql")(0)("stringasql").ToString)
         Assert.Contains("NC", Stampa("blocchi")(0)("html").ToString)
+        Assert.Contains("<img", Stampa("blocchi")(0)("html").ToString)
         Assert.Equal("<Totale>", UI(Function()
                                        Dim T As New TXTextControl.TextControl
                                        T.Load(Convert.FromBase64String(Stampa("blocchi")(0)("corpo").ToString), TXTextControl.BinaryStreamType.InternalUnicodeFormat)

@@ -23,6 +23,16 @@ Public Class FinestreTests
             Assert.True(UI(Function() B.Voci(0).Visible))
             Assert.True(UI(Function() B.Voci(0).Bounds.Width > 0 AndAlso B.Voci(0).Bounds.Height > 0))
         Next
+        ' A plain user gets Add Language only: Save Translations stays hidden, as at start.
+        UI(Sub() MMain.FM.ListaForm.ToList.ForEach(Sub(F) F.Close()))
+        MMain.SuperUtente = False
+        Try
+            Apri()
+        Finally
+            MMain.SuperUtente = True
+        End Try
+        Assert.False(UI(Function() MMain.FM.BarButtonItem4.Voci(0).Available))
+        Assert.True(UI(Function() MMain.FM.BarButtonItem5.Voci(0).Visible))
     End Sub
 
     <Fact>

@@ -29,7 +29,7 @@ Public Module Programma
         Sq(Path.Combine(d, "data.mdb"), File.ReadAllText(Path.Combine(d, "data.sql")))
         Sq(Path.Combine(d, "DUMMY.mdb"), File.ReadAllText(Path.Combine(d, "DUMMY.sql")))
         ' No test reaches the coded update server: the setting points at a closed port of this machine.
-        File.WriteAllText(Path.Combine(d, "data.json"), "{""DEVELOPER"":1,""UPDATESERVER"":""http://127.0.0.1:9/""}")
+        File.WriteAllText(Path.Combine(d, "data.json"), "{""DEVELOPER"":1,""UPDATESERVER"":""http://127.0.0.1:9/"",""SYNCUSER"":""sync@vendor.example"",""SYNCDATABASE"":""<SYNC_DATABASE>"",""SYNCPASSWORD"":""<SYNC_PASSWORD>""}")
         Dim t As New Thread(Sub() MMain.Main())
         t.SetApartmentState(ApartmentState.STA)
         t.IsBackground = True

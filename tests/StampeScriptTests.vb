@@ -76,6 +76,13 @@ Public Class StampeScriptTests
         Assert.Equal("-|-|-|-|-", Testi(F))
         UI(Sub() F.BarButtonItem2.PerformClick())
         Assert.Equal("No print to save", UI(Function() MMain.FM.Label1.Text))
+        ' A print with more blocks than editors is not saved whole: its error is not followed by "Print updated".
+        Clic(F.AccordionControl1, "Receipt")
+        Dim Blocchi As JArray = UI(Function() F.AccordionControl1.Elements(1).Tag(1)("blocchi"))
+        UI(Sub() Blocchi.Add(New JObject))
+        UI(Sub() F.BarButtonItem2.PerformClick())
+        Assert.NotEqual("Print updated", UI(Function() MMain.FM.Label1.Text))
+        UI(Sub() Blocchi.Last.Remove())
 
         ' Saved edits stay; restore drops the unsaved ones.
         Clic(F.AccordionControl1, "Receipt")

@@ -74,6 +74,14 @@ INSERT INTO note VALUES (1,'x');
         ' The copy stays as the backup, the moved-aside original is gone.
         Assert.Single(Directory.GetFiles(Cartella, Path.GetFileNameWithoutExtension(D) & "_*.mdb"))
         Assert.False(File.Exists(Path.ChangeExtension(D, "old")))
+        ' A database with another password is refused each time, and leaves no .old behind.
+        Dim Altra = Db("CREATE TABLE MSysPassword (pwd TEXT); INSERT INTO MSysPassword VALUES ('altra');")
+        UI(Sub() F.ButtonEdit1.Text = Altra)
+        For Each Volta In {1, 2}
+            UI(Sub() F.SimpleButton1.PerformClick())
+            Assert.Equal("Not a valid password.", UI(Function() F.Label1.Text))
+        Next
+        Assert.False(File.Exists(Path.ChangeExtension(Altra, "old")))
         UI(Sub() F.Close())
     End Sub
 
@@ -182,10 +190,13 @@ INSERT INTO note VALUES (1,'x');
         Dim A = Db($"DELETE FROM clienti; INSERT INTO clienti VALUES
  ('c1','',{Y}0310120000,0,'mario','','Nuovo',42,12.5,'1980-05-06 00:00:00',1,X'0102',''), ('c2','',{Y}0101000000,0,'mario','','A2',1,1,NULL,0,NULL,''),
  ('c3','',{Y}0401000000,0,'mario','','Terzo',3,3.5,'2000-01-02 03:04:05',1,X'AABB',''), ('c4','',20190101000000,0,'mario','','Vecchio',4,4,NULL,0,NULL,''),
- ('c5','',{Y}0501000000,0,'mario','','A5',5,5,NULL,0,NULL,'');")
-        Dim B = Db($"DELETE FROM clienti; INSERT INTO clienti (gguid, tid, nome, attivo) VALUES ('c1',{Y}0101000000,'B1',0), ('c2',{Y}0201000000,'B2',1), ('c5',{Y}0501000000,'B5',0);")
+ ('c5','',{Y}0501000000,0,'mario','','A5',5,5,NULL,0,NULL,''), ('c6','',{Y}0601000000,0,'mario','','A6',6,6,NULL,NULL,NULL,'');
+ CREATE TABLE [archivio clienti] (gguid TEXT, tid DOUBLE);")
+        ' B's column extra, which A lacks, keeps its value.
+        Dim B = Db($"DELETE FROM clienti; ALTER TABLE clienti ADD COLUMN extra TEXT; INSERT INTO clienti (gguid, tid, nome, attivo, extra) VALUES ('c1',{Y}0101000000,'B1',0,'tenuto'), ('c2',{Y}0201000000,'B2',1,''), ('c5',{Y}0501000000,'B5',0,'');")
         Dim F = Strumento(Of FFusioneDB)(10)
         Premi(F.ButtonEdit1, A)
+        Assert.Equal({"archivio clienti", "clienti", "righe", "stati"}, Righe(F.GridControl3, "nometabella"))
         Premi(F.ButtonEdit2, B)
         Assert.Equal({"clienti", "righe", "stati"}, Righe(F.GridControl1, "nometabella"))
         Risposte.Enqueue("Yes")
@@ -193,7 +204,9 @@ INSERT INTO note VALUES (1,'x');
         Assert.Equal("Merge completed", UI(Function() F.Label1.Text))
         ' c1 newer in A: updated; c2 older and c5 equal: kept; c3 new: inserted; c4 out of the date range: left out.
         Assert.Equal($"c1|{Y}0310120000.0|Nuovo|42|12.5|1980-05-06 00:00:00|1|0102 / c2|{Y}0201000000.0|B2||||1| / c3|{Y}0401000000.0|Terzo|3|3.5|2000-01-02 03:04:05|1|AABB / c5|{Y}0501000000.0|B5||||0|",
-                     Sql(B, "SELECT gguid, tid, nome, eta, importo, nascita, attivo, hex(foto) FROM clienti ORDER BY gguid;"))
+                     Sql(B, "SELECT gguid, tid, nome, eta, importo, nascita, attivo, hex(foto) FROM clienti WHERE gguid<>'c6' ORDER BY gguid;"))
+        ' c6, new with a null yes/no, goes in as no.
+        Assert.Equal("tenuto / c6|0", Sql(B, "SELECT extra FROM clienti WHERE gguid='c1'; SELECT gguid, attivo FROM clienti WHERE gguid='c6';"))
         UI(Sub() F.Close())
     End Sub
 
@@ -244,6 +257,11 @@ INSERT INTO clienti (gguid) VALUES ('old');", "")
         Assert.Equal(Stati, Analisi(G))
         Copia(G)
         UI(Sub() G.Close())
+        ' An insert the destination refuses stops the copy with its error.
+        Sql(B, "CREATE UNIQUE INDEX unico ON clienti(length(gguid));")
+        Risposte.Enqueue("Yes")
+        UI(Sub() F.BarButtonItem1.PerformClick())
+        Assert.Contains("constraint", UI(Function() MMain.FM.Label1.Text), StringComparison.OrdinalIgnoreCase)
         ' The same file as source and destination is refused.
         Premi(F.ButtonEdit2, A)
         Assert.Equal("Stesso database", UI(Function() MMain.FM.Label1.Text))

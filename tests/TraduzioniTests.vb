@@ -98,6 +98,17 @@ Public Class TraduzioniTests
         Assert.Equal(1, Db.Rows.Count)
         Assert.Equal("Ordini 2", Db.Rows(0)("translation"))
         Assert.Equal("Orders", Db.Rows(0)("word"))
+
+        ' A stored null translation shows as untranslated; cleared in the grid, a translation saves as empty.
+        UI(Sub() MMain.NT.EseguiSQL("UPDATE translations SET [translation]=NULL WHERE [language]='" & L & "'"))
+        UI(Sub() F.ComboBoxEdit1.SelectedIndex = 0)
+        UI(Sub() F.ComboBoxEdit1.SelectedIndex = F.ComboBoxEdit1.Properties.Items.IndexOf(L))
+        Assert.All(UI(Function() F.GridControl1.Grid.Rows.Cast(Of DataGridViewRow).SelectMany(Function(R) R.Cells.Cast(Of DataGridViewCell)).Select(Function(C) C.FormattedValue).ToList), Sub(V) Assert.NotNull(V))
+        Modifica("Ordini")
+        Modifica(Nothing)
+        UI(Sub() MMain.FM.BarButtonItem4.PerformClick())
+        Assert.Equal("Translations successfully saved", Stato())
+        Assert.Equal("", UI(Function() MMain.NT.Tabella("SELECT * FROM translations WHERE [language]='" & L & "'").Rows(0)("translation")))
     End Sub
 
     <Fact>
@@ -107,10 +118,10 @@ Public Class TraduzioniTests
         UI(Sub() F.BarButtonItem18.PerformClick())
         Assert.Equal("Select language", Stato())
         Lingua(F, "Total", "Totale", "Orders", "Ordini")
-        UI(Sub() F.RC.Text = "Total of ""Orders"" and Totals.")
+        UI(Sub() F.RC.Text = "Total of ""Orders"" and Totals. SubTotal.")
         Risposte.Enqueue("Yes")
         UI(Sub() F.BarButtonItem18.PerformClick())
-        Assert.Equal("Totale of ""Ordini"" and Totals.", UI(Function() F.RC.Text))
+        Assert.Equal("Totale of ""Ordini"" and Totals. SubTotal.", UI(Function() F.RC.Text))
     End Sub
 
     ''' <summary>A right click, as the control raises it.</summary>
