@@ -89,7 +89,7 @@ Class FFusioneDB
 
         'apro connessione
         Try
-            If Not IsNothing(CNA) Then CNA.Close()
+            CNA.Close()
             CNA = New OleDbConnection
             CNA.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + ButtonEdit1.Text + ";Persist Security Info=False;Jet OLEDB:Database Password=YOUR_DB_PASSWORD"
             CNA.Open()
@@ -146,7 +146,7 @@ Class FFusioneDB
 
         'apro connessione
         Try
-            If Not IsNothing(CNB) Then CNB.Close()
+            CNB.Close()
             CNB = New OleDbConnection
             CNB.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + ButtonEdit2.Text + ";Persist Security Info=False;Jet OLEDB:Database Password=YOUR_DB_PASSWORD"
             CNB.Open()
@@ -243,11 +243,11 @@ Class FFusioneDB
             ' Cleared so that tables from an earlier run are not merged again.
             copia.Clear()
             'apro connessione database
-            If Not IsNothing(CNA) Then CNA.Close()
+            CNA.Close()
             CNA = New OleDbConnection
             CNA.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + ButtonEdit1.Text + ";Persist Security Info=False;Jet OLEDB:Database Password=YOUR_DB_PASSWORD"
             CNA.Open()
-            If Not IsNothing(CNB) Then CNB.Close()
+            CNB.Close()
             CNB = New OleDbConnection
             CNB.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + ButtonEdit2.Text + ";Persist Security Info=False;Jet OLEDB:Database Password=YOUR_DB_PASSWORD"
             CNB.Open()

@@ -80,6 +80,7 @@ Public Class StampeScriptTests
         Clic(F.AccordionControl1, "Receipt")
         Dim Blocchi As JArray = UI(Function() F.AccordionControl1.Elements(1).Tag(1)("blocchi"))
         UI(Sub() Blocchi.Add(New JObject))
+        UI(Sub() MMain.FM.Timer1.Stop())
         UI(Sub() F.BarButtonItem2.PerformClick())
         Assert.NotEqual("Print updated", UI(Function() MMain.FM.Label1.Text))
         UI(Sub() Blocchi.Last.Remove())

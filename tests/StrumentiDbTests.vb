@@ -77,6 +77,7 @@ INSERT INTO note VALUES (1,'x');
         ' A database with another password is refused each time, and leaves no .old behind.
         Dim Altra = Db("CREATE TABLE MSysPassword (pwd TEXT); INSERT INTO MSysPassword VALUES ('altra');")
         UI(Sub() F.ButtonEdit1.Text = Altra)
+        UI(Sub() F.Timer1.Stop())
         For Each Volta In {1, 2}
             UI(Sub() F.SimpleButton1.PerformClick())
             Assert.Equal("Not a valid password.", UI(Function() F.Label1.Text))
@@ -257,8 +258,10 @@ INSERT INTO clienti (gguid) VALUES ('old');", "")
         Assert.Equal(Stati, Analisi(G))
         Copia(G)
         UI(Sub() G.Close())
-        ' An insert the destination refuses stops the copy with its error.
+        ' An insert the destination refuses stops the copy with its error (the status line's timer, left running by the
+        ' copies above, is stopped so that it does not reset the message first).
         Sql(B, "CREATE UNIQUE INDEX unico ON clienti(length(gguid));")
+        UI(Sub() MMain.FM.Timer1.Stop())
         Risposte.Enqueue("Yes")
         UI(Sub() F.BarButtonItem1.PerformClick())
         Assert.Contains("constraint", UI(Function() MMain.FM.Label1.Text), StringComparison.OrdinalIgnoreCase)
