@@ -1,6 +1,6 @@
 Imports TemplateBuilderN4
 
-''' <summary>Open package (issue 3): the package window shows every page filled from the package.</summary>
+''' <summary>Open package: the package window shows every page filled from the package.</summary>
 Public Class AperturaTests
     <Fact>
     Public Sub ApreIlPacchettoERiempieOgniPagina()

@@ -4,7 +4,7 @@ Imports Newtonsoft.Json.Linq
 Imports TemplateBuilderN4
 
 ''' <summary>
-''' Export (issue 5, item 1): a package made here is opened through FMain, edited in the package
+''' Export: a package made here is opened through FMain, edited in the package
 ''' window, exported with BarButtonItem1 (MMain.CreaPacchetto) and opened again.
 ''' </summary>
 Public Class CreaPacchettoTests

@@ -1,7 +1,7 @@
 Imports TemplateBuilderN4
 
 ''' <summary>
-''' Main window with package windows (issues 12, 16): the translation buttons after Open, the pages and the keys of
+''' Main window with package windows: the translation buttons after Open, the pages and the keys of
 ''' a second package window, the tabs that bring a package window to the front, and Save Translations of that window.
 ''' </summary>
 Public Class FinestreTests

@@ -4,7 +4,7 @@ Imports Newtonsoft.Json.Linq
 Imports TemplateBuilderN4
 
 ''' <summary>
-''' Package editing (issue 5, items 2-5): delete / mark all / invert marks, Add package, the JSON of a
+''' Package editing: delete / mark all / invert marks, Add package, the JSON of a
 ''' table, field or row, and the super user's seed and owner buttons, each seen in the exported package.
 ''' </summary>
 Public Class ModificaPacchettoTests

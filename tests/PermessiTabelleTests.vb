@@ -5,7 +5,7 @@ Imports NPOI.SS.UserModel
 Imports TemplateBuilderN4
 
 ''' <summary>
-''' Permissions, categories and the package's rows as tables (issue 7), on the sample package with a
+''' Permissions, categories and the package's rows as tables, on the sample package with a
 ''' second table "customers" (field "name", displayable by (admin) and Sales), a category "Warehouse" (16)
 ''' and rows of orders and customers.
 ''' </summary>

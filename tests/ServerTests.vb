@@ -1,7 +1,7 @@
 Imports TemplateBuilderN4
 
 ''' <summary>
-''' Issue 9: Synchronize data (FMain.BarButtonItem2) against the stand-in server database, and the update check
+''' Synchronize data (FMain.BarButtonItem2) against the stand-in server database, and the update check
 ''' against the stand-in update server (stubs/UpdateServer), run in a separate copy of the program.
 ''' </summary>
 Public Class ServerTests

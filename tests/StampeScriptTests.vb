@@ -4,7 +4,7 @@ Imports Newtonsoft.Json.Linq
 Imports TemplateBuilderN4
 
 ''' <summary>
-''' Prints and scripts pages (issue 6): a package with two prints with blocks and SQL strings, a print
+''' Prints and scripts pages: a package with two prints with blocks and SQL strings, a print
 ''' without blocks and two scripts (one with D-ONE 1), opened through FMain and worked as a user does.
 ''' </summary>
 Public Class StampeScriptTests

@@ -2,7 +2,7 @@ Imports TemplateBuilderN4
 Imports Ionic.Zip
 Imports Newtonsoft.Json.Linq
 
-''' <summary>The database tools of the Tools menu (issue 8), run from the menu on databases made here.</summary>
+''' <summary>The database tools of the Tools menu, run from the menu on databases made here.</summary>
 Public Class StrumentiDbTests
     Shared ReadOnly Y As Integer = Now.Year
     Shared ReadOnly Cartella As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath, "strumenti_" & Guid.NewGuid.ToString("N"))).FullName

@@ -4,7 +4,7 @@ Imports Newtonsoft.Json.Linq
 Imports TemplateBuilderN4
 
 ''' <summary>
-''' Translations (issue 4): the language list, the translation grid, Save Translations, Add Language,
+''' Translations: the language list, the translation grid, Save Translations, Add Language,
 ''' translating a script and the right-click translation menus.
 ''' </summary>
 Public Class TraduzioniTests
