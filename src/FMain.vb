@@ -2,7 +2,6 @@ Imports System.Collections.Generic
 Imports System.Windows.Forms
 Imports DevExpress.XtraBars.Docking2010
 Imports DevExpress.XtraBars
-Imports doneres
 Imports System.Data.OleDb
 Imports System.Net
 Imports Newtonsoft.Json

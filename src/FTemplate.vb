@@ -1,5 +1,3 @@
-Imports TemplateBuilderN4.MyExtensions
-
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Class FTemplate
     Inherits DevExpress.XtraEditors.XtraForm

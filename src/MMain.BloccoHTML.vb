@@ -227,7 +227,7 @@ Partial Module MMain
         Lista_Stati = 21
     End Enum
 
-    ' MMain.2.vb imports NT for these; an Imports can't name an instance, so they are reached here.
+    ' The package loading (MMain.CaricaPacchetto.vb) calls these NT functions without NT.
     Public Function NPAR(Valore As String) As String
         Return NT.NPAR(Valore)
     End Function

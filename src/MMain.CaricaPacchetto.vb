@@ -5,9 +5,6 @@ Imports DevExpress.XtraBars.Navigation
 Imports System.Runtime.InteropServices
 Imports System.Drawing.Printing
 Imports System.Drawing
-Imports TemplateBuilderN4.RClient
-Imports TemplateBuilderN4.SuperSemi
-Imports TemplateBuilderN4.NT
 Imports Newtonsoft.Json
 Imports TemplateBuilderN4.MMain
 Imports System.Text.RegularExpressions
