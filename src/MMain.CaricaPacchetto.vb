@@ -26,7 +26,7 @@ Partial Module MMain
     ''' </summary>
     Public Function CaricaPacchetto(FormTemplate As FTemplate, Template As Dictionary(Of String, Object)) As Dictionary(Of String, Object)
         Try
-            ' The data object carries the header values shown on the form. It is read again at 143
+            ' The data object carries the header values shown on the form. It is read again below
             ' to extract translatable terms.
             If Template.ContainsKey("data") Then
                 Dim dati As JObject = Template("data")
@@ -85,9 +85,8 @@ Partial Module MMain
                         righe.Rows.Add(riga)
                     Next
                 End If
-                Dim conditions1 As JObject = Template("conditions")
-                If conditions1.TryGetValue("fields", Nothing) Then
-                    For Each tabella As JValue In conditions1("fields")
+                If conditions.TryGetValue("fields", Nothing) Then
+                    For Each tabella As JValue In conditions("fields")
                         Dim riga As DataRow = righe.NewRow
                         If Mid(tabella.ToString, 1, 1) = "!" Then
                             riga("nonpresente") = True
@@ -96,11 +95,11 @@ Partial Module MMain
                         End If
                         ' Each entry has the form table.field. For example, "!orders.total" gives
                         ' nonpresente True, tabella "orders" and campo "total". Any parts after a
-                        ' second dot are ignored. An entry without a dot has no leva(1), and the
+                        ' second dot are ignored. An entry without a dot has no parti(1), and the
                         ' resulting exception ends the whole load through the outer handler.
-                        Dim leva() As String = Split(Replace(tabella.ToString, "!", ""), ".")
-                        riga("tabella") = leva(0)
-                        riga("campo") = leva(1)
+                        Dim parti() As String = Split(Replace(tabella.ToString, "!", ""), ".")
+                        riga("tabella") = parti(0)
+                        riga("campo") = parti(1)
                         righe.Rows.Add(riga)
                     Next
                 End If
@@ -141,7 +140,7 @@ Partial Module MMain
             Dim righe2 As DataTable = FormTemplate.GridControl1.DataSource
             Dim perm As Boolean = False
             ' The first sync_box pass reads only permission categories. All other sync_box tables
-            ' are handled in the second pass at 934.
+            ' are handled in the second pass below.
             If Template.ContainsKey("sync_box") Then
                 For Each tabella As JObject In Template("sync_box")
                     ' cvalues holds a JSON object serialised as text, so it is parsed a second
@@ -187,19 +186,19 @@ Partial Module MMain
             Dim righe3 As DataTable = FormTemplate.GridControl7.DataSource
             If Template.ContainsKey("data") Then
                 ' Re-parsing the data object as a plain dictionary leaves nested values as
-                ' Json.NET tokens, which is why BOXW can be cast to a JArray at 212.
-                Dim datypes As Dictionary(Of String, Object) = JsonConvert.DeserializeObject(Of Dictionary(Of String, Object))(Template("data").ToString)
+                ' Json.NET tokens, which is why BOXW can be cast to a JArray below.
+                Dim datiPacchetto As Dictionary(Of String, Object) = JsonConvert.DeserializeObject(Of Dictionary(Of String, Object))(Template("data").ToString)
                 If SuperUtente Then
                     ' LIM must decrypt to a JSON object. Only its keys become terms, and its
                     ' values are ignored.
-                    If datypes.TryGetValue("LIM", Nothing) Then
-                        Dim dff As Dictionary(Of String, Object) = JsonConvert.DeserializeObject(Of Dictionary(Of String, Object))(DECRIPTA(datypes("LIM").ToString, ""))
-                        Dim luca As New List(Of String)(dff.Keys)
-                        For Each wo As String In luca
+                    If datiPacchetto.TryGetValue("LIM", Nothing) Then
+                        Dim gruppiDati As Dictionary(Of String, Object) = JsonConvert.DeserializeObject(Of Dictionary(Of String, Object))(DECRIPTA(datiPacchetto("LIM").ToString, ""))
+                        Dim gruppi As New List(Of String)(gruppiDati.Keys)
+                        For Each gruppo As String In gruppi
                             Dim riga As DataRow = righe2.NewRow
                             riga("tipooggetto") = "Data group"
-                            riga("termine") = wo
-                            riga("valore") = wo
+                            riga("termine") = gruppo
+                            riga("valore") = gruppo
                             riga("tabella") = ""
                             riga("traduzione") = ""
                             riga("tipo") = TipOggetto.DescrizioneGruppoDati
@@ -212,11 +211,11 @@ Partial Module MMain
                 ' TWE and DWE are both stored as "Title home" with type TitoloHome. TBWE and TBWE2
                 ' below share the type TestoBottoneBenvenuto. These header terms are extracted
                 ' only for a super user.
-                If datypes.ContainsKey("TWE") And SuperUtente Then
+                If datiPacchetto.ContainsKey("TWE") And SuperUtente Then
                     Dim riga As DataRow = righe2.NewRow
                     riga("tipooggetto") = "Title home"
-                    riga("termine") = datypes("TWE").ToString
-                    riga("valore") = datypes("TWE").ToString
+                    riga("termine") = datiPacchetto("TWE").ToString
+                    riga("valore") = datiPacchetto("TWE").ToString
                     riga("tabella") = ""
                     riga("traduzione") = ""
                     riga("tipo") = TipOggetto.TitoloHome
@@ -224,11 +223,11 @@ Partial Module MMain
                     riga("nn") = 0
                     righe2.Rows.Add(riga)
                 End If
-                If datypes.ContainsKey("TBWE") And SuperUtente Then
+                If datiPacchetto.ContainsKey("TBWE") And SuperUtente Then
                     Dim riga As DataRow = righe2.NewRow
                     riga("tipooggetto") = "Text button home"
-                    riga("termine") = datypes("TBWE").ToString
-                    riga("valore") = datypes("TBWE").ToString
+                    riga("termine") = datiPacchetto("TBWE").ToString
+                    riga("valore") = datiPacchetto("TBWE").ToString
                     riga("tabella") = ""
                     riga("traduzione") = ""
                     riga("tipo") = TipOggetto.TestoBottoneBenvenuto
@@ -236,11 +235,11 @@ Partial Module MMain
                     riga("nn") = 0
                     righe2.Rows.Add(riga)
                 End If
-                If datypes.ContainsKey("TBWE2") And SuperUtente Then
+                If datiPacchetto.ContainsKey("TBWE2") And SuperUtente Then
                     Dim riga As DataRow = righe2.NewRow
                     riga("tipooggetto") = "Text button home"
-                    riga("termine") = datypes("TBWE2").ToString
-                    riga("valore") = datypes("TBWE2").ToString
+                    riga("termine") = datiPacchetto("TBWE2").ToString
+                    riga("valore") = datiPacchetto("TBWE2").ToString
                     riga("tabella") = ""
                     riga("traduzione") = ""
                     riga("tipo") = TipOggetto.TestoBottoneBenvenuto
@@ -248,11 +247,11 @@ Partial Module MMain
                     riga("nn") = 0
                     righe2.Rows.Add(riga)
                 End If
-                If datypes.ContainsKey("DWE") And SuperUtente Then
+                If datiPacchetto.ContainsKey("DWE") And SuperUtente Then
                     Dim riga As DataRow = righe2.NewRow
                     riga("tipooggetto") = "Title home"
-                    riga("termine") = datypes("DWE").ToString
-                    riga("valore") = datypes("DWE").ToString
+                    riga("termine") = datiPacchetto("DWE").ToString
+                    riga("valore") = datiPacchetto("DWE").ToString
                     riga("tabella") = ""
                     riga("traduzione") = ""
                     riga("tipo") = TipOggetto.TitoloHome
@@ -262,8 +261,8 @@ Partial Module MMain
                 End If
                 ' Each home pane adds two rows, its title T and its wording D, both typed Home. A
                 ' pane missing either key throws, which ends the whole load.
-                If datypes.ContainsKey("BOXW") And SuperUtente Then
-                    Dim boxw As JArray = datypes("BOXW")
+                If datiPacchetto.ContainsKey("BOXW") And SuperUtente Then
+                    Dim boxw As JArray = datiPacchetto("BOXW")
                     For Each xx As JObject In boxw
                         Dim riga As DataRow = righe2.NewRow
                         riga("tipooggetto") = "Panes home"
@@ -425,8 +424,8 @@ Partial Module MMain
                                     ' Each reference in the expression becomes a term. A dotted
                                     ' reference such as orders.total adds the table "orders" and
                                     ' the field "total" separately.
-                                    Dim toconbar = EstraiListaCondizioni(Expression("exp").ToString)
-                                    For Each el In toconbar
+                                    Dim riferimenti = EstraiListaCondizioni(Expression("exp").ToString)
+                                    For Each el In riferimenti
                                         If InStr(el, ".") > 0 Then
                                             ' NPAR is applied to the whole reference before
                                             ' splitting. The table part is then checked against
@@ -528,8 +527,8 @@ Partial Module MMain
                                                 ' When TAA is present, ABBI must be present as well.
                                                 ' A missing ABBI raises here and skips the rest of
                                                 ' this table's param.
-                                                Dim abbinarPippo As JArray = xx2("ABBI")
-                                                For Each xx3 As JObject In abbinarPippo
+                                                Dim abbinamenti As JArray = xx2("ABBI")
+                                                For Each xx3 As JObject In abbinamenti
                                                     riga = righe2.NewRow
                                                     riga("tipooggetto") = "Distributor combination"
                                                     riga("termine") = xx3("FROM").ToString
@@ -636,8 +635,8 @@ Partial Module MMain
                                     End If
                                     ' Field references inside the title are listed even when the
                                     ' title text itself is empty.
-                                    Dim toconbar = EstraiListaCondizioni(dict2("title").ToString)
-                                    For Each el In toconbar
+                                    Dim riferimenti = EstraiListaCondizioni(dict2("title").ToString)
+                                    For Each el In riferimenti
                                         If Not (FormTemplate.CampiFatti.Contains(NPAR(el))) Then
                                             riga = righe2.NewRow
                                             riga("tipooggetto") = "Field name ->"
@@ -668,8 +667,8 @@ Partial Module MMain
                                             riga("nn") = 0
                                             righe2.Rows.Add(riga)
                                         End If
-                                        toconbar = EstraiListaCondizioni(dict2("subtitle").ToString)
-                                        For Each el In toconbar
+                                        riferimenti = EstraiListaCondizioni(dict2("subtitle").ToString)
+                                        For Each el In riferimenti
                                             If Not (FormTemplate.CampiFatti.Contains(NPAR(el))) Then
                                                 riga = righe2.NewRow
                                                 riga("tipooggetto") = "Field name ->"
@@ -686,8 +685,8 @@ Partial Module MMain
                                         Next
                                     End If
                                     If Not IsNothing(dict2("value")) Then
-                                        toconbar = EstraiListaCondizioni(dict2("value").ToString)
-                                        For Each el In toconbar
+                                        riferimenti = EstraiListaCondizioni(dict2("value").ToString)
+                                        For Each el In riferimenti
                                             If Not (FormTemplate.CampiFatti.Contains(NPAR(el))) Then
                                                 riga = righe2.NewRow
                                                 riga("tipooggetto") = "Field name ->"
@@ -800,7 +799,7 @@ Partial Module MMain
                             End Try
                         End If
 
-                        ' Unlike the check at 263, this TabelleInfo lookup uses the table name as
+                        ' Unlike the tables pass, this TabelleInfo lookup uses the table name as
                         ' it stands, not lower-cased.
                         If Not (FormTemplate.TabelleFatte.Contains(xx("tablename").ToString)) And Not TabelleInfo.Contains(xx("tablename").ToString) Then
                             Try
@@ -946,8 +945,8 @@ Partial Module MMain
                                             End If
                                         End If
                                         If ab1("FROM").ToString <> "" Then
-                                            Dim toconbar = EstraiListaCondizioni(ab1("FROM").ToString)
-                                            For Each el In toconbar
+                                            Dim riferimenti = EstraiListaCondizioni(ab1("FROM").ToString)
+                                            For Each el In riferimenti
                                                 If Not (FormTemplate.CampiFatti.Contains(NPAR(el))) Then
                                                     If Not CampoInfo(ff("ntab"), NPAR(el)) Then
                                                         Dim riga As DataRow = righe2.NewRow
@@ -988,8 +987,8 @@ Partial Module MMain
                                         End If
                                     End If
                                     If ab1("FROM").ToString <> "" Then
-                                        Dim toconbar = EstraiListaCondizioni(ab1("FROM").ToString)
-                                        For Each el In toconbar
+                                        Dim riferimenti = EstraiListaCondizioni(ab1("FROM").ToString)
+                                        For Each el In riferimenti
                                             If Not (FormTemplate.CampiFatti.Contains(NPAR(el))) Then
                                                 If Not CampoInfo(ff("ntab"), NPAR(el)) Then
                                                     Dim riga As DataRow = righe2.NewRow
@@ -1048,8 +1047,8 @@ Partial Module MMain
                                             End If
                                         End If
                                         If ab2("FROM").ToString <> "" Then
-                                            Dim toconbar = EstraiListaCondizioni(ab2("FROM").ToString)
-                                            For Each el In toconbar
+                                            Dim riferimenti = EstraiListaCondizioni(ab2("FROM").ToString)
+                                            For Each el In riferimenti
                                                 If Not (FormTemplate.CampiFatti.Contains(NPAR(el))) Then
                                                     If Not CampoInfo(ab1("ntab").ToString, NPAR(el)) Then
                                                         Dim riga As DataRow = righe2.NewRow
@@ -1101,7 +1100,7 @@ Partial Module MMain
                             FormTemplate.GGUIDFatti.Add(xx("gguid").ToString)
                             If xx("tablename").ToString = "so_scriptslua" Then
                                 ' Lua scripts go to the permission grid and to AccordionControl2.
-                                ' Their script name term is added later, by the block at 1087.
+                                ' Their script name term is added later, by the script name block.
                                 Dim dict As Dictionary(Of String, Object) = JsonConvert.DeserializeObject(Of Dictionary(Of String, Object))(xx("cvalues").ToString)
                                 Dim riga1 As DataRow = righe3.NewRow
                                 riga1("tipooggetto") = "Script Lua"
@@ -1137,7 +1136,7 @@ Partial Module MMain
                             If xx("tablename").ToString = "so_prints" Then
                                 ' The whole print block sits in its own Try, so one unreadable
                                 ' layout skips only the rest of that print. The print name term is
-                                ' added separately at 1571.
+                                ' added separately below.
                                 Try
                                     Dim dict As Dictionary(Of String, Object) = JsonConvert.DeserializeObject(Of Dictionary(Of String, Object))(xx("cvalues").ToString)
                                     Dim riga1 As DataRow = righe3.NewRow
@@ -1177,54 +1176,54 @@ Partial Module MMain
                                             FormTemplate.TestoBase.ResetContents()
                                             FormTemplate.TestoBase.Load(vec, TXTextControl.BinaryStreamType.InternalUnicodeFormat)
 
-                                            Dim prova As TXTextControl.TextField = Nothing
+                                            Dim campoTesto As TXTextControl.TextField = Nothing
                                             ' Each text field yields a label term from its visible
                                             ' text and, when its Name holds JSON, a field name
                                             ' term from NC.
-                                            For obi = 0 To FormTemplate.TestoBase.TextFields.Count - 1
-                                                prova = FormTemplate.TestoBase.TextFields(obi)
+                                            For k = 0 To FormTemplate.TestoBase.TextFields.Count - 1
+                                                campoTesto = FormTemplate.TestoBase.TextFields(k)
                                                 ' Angle brackets are stripped from the shown text.
                                                 ' For example, "<Total>" becomes "Total".
-                                                Dim ttbz = Replace(prova.Text, "<", "")
-                                                ttbz = Replace(ttbz, ">", "")
-                                                If Not (FormTemplate.EtichetteCampiFatti.Contains(ttbz)) Then
+                                                Dim etichetta = Replace(campoTesto.Text, "<", "")
+                                                etichetta = Replace(etichetta, ">", "")
+                                                If Not (FormTemplate.EtichetteCampiFatti.Contains(etichetta)) Then
                                                     Dim riga = righe2.NewRow
                                                     riga("tipooggetto") = "Field label ->"
-                                                    riga("termine") = ttbz
-                                                    riga("valore") = ttbz
+                                                    riga("termine") = etichetta
+                                                    riga("valore") = etichetta
                                                     riga("tabella") = ""
                                                     riga("traduzione") = ""
                                                     riga("tipo") = TipOggetto.EtichettaCampo
                                                     riga("gguid") = ""
                                                     riga("nn") = 0
                                                     righe2.Rows.Add(riga)
-                                                    FormTemplate.EtichetteCampiFatti.Add(ttbz)
+                                                    FormTemplate.EtichetteCampiFatti.Add(etichetta)
                                                 End If
                                                 Dim dict5 As Dictionary(Of String, Object) = Nothing
-                                                If Not IsNothing(prova) Then
+                                                If Not IsNothing(campoTesto) Then
                                                     ' Only a Name containing "{" is parsed as JSON.
                                                     ' Other names yield no field name.
-                                                    If prova.Name.Contains("{") Then
-                                                        dict5 = JsonConvert.DeserializeObject(Of Dictionary(Of String, Object))(prova.Name)
+                                                    If campoTesto.Name.Contains("{") Then
+                                                        dict5 = JsonConvert.DeserializeObject(Of Dictionary(Of String, Object))(campoTesto.Name)
                                                     End If
                                                 End If
                                                 If Not IsNothing(dict5) Then
                                                     ' NC values starting with "$" or "<" are not added
                                                     ' as field names.
                                                     If Mid(dict5("NC").ToString, 1, 1) <> "$" AndAlso Mid(dict5("NC").ToString, 1, 1) <> "<" Then
-                                                        Dim ccd = dict5("NC").ToString
-                                                        If Not (FormTemplate.CampiFatti.Contains(ccd)) Then
+                                                        Dim campoNC = dict5("NC").ToString
+                                                        If Not (FormTemplate.CampiFatti.Contains(campoNC)) Then
                                                             Dim riga = righe2.NewRow
                                                             riga("tipooggetto") = "Field name ->"
-                                                            riga("termine") = ccd
-                                                            riga("valore") = ccd
+                                                            riga("termine") = campoNC
+                                                            riga("valore") = campoNC
                                                             riga("tabella") = ""
                                                             riga("traduzione") = ""
                                                             riga("tipo") = TipOggetto.NomeCampo
                                                             riga("gguid") = ""
                                                             riga("nn") = 0
                                                             righe2.Rows.Add(riga)
-                                                            FormTemplate.CampiFatti.Add(ccd)
+                                                            FormTemplate.CampiFatti.Add(campoNC)
                                                         End If
                                                     End If
                                                 End If
@@ -1232,28 +1231,28 @@ Partial Module MMain
 
                                             ' For images, any non-empty NC becomes a field name,
                                             ' with no "$" or "<" filter.
-                                            For obi = 0 To FormTemplate.TestoBase.Images.Count - 1
-                                                Dim HHH = DirectCast(FormTemplate.TestoBase.Images(obi), TXTextControl.Image)
+                                            For k = 0 To FormTemplate.TestoBase.Images.Count - 1
+                                                Dim immagine = DirectCast(FormTemplate.TestoBase.Images(k), TXTextControl.Image)
                                                 ' Every image Name is parsed as JSON with no check
                                                 ' for "{". A name that is not JSON raises inside the
-                                                ' print Try at 970, which skips the remaining blocks
+                                                ' print Try, which skips the remaining blocks
                                                 ' and the stringhesql tables of this print.
-                                                Dim dict5 As Dictionary(Of String, Object) = JsonConvert.DeserializeObject(Of Dictionary(Of String, Object))(HHH.Name)
+                                                Dim dict5 As Dictionary(Of String, Object) = JsonConvert.DeserializeObject(Of Dictionary(Of String, Object))(immagine.Name)
                                                 If Not IsNothing(dict5) Then
                                                     If dict5("NC").ToString <> "" Then
-                                                        Dim ccd = dict5("NC").ToString
-                                                        If Not (FormTemplate.CampiFatti.Contains(ccd)) Then
+                                                        Dim campoNC = dict5("NC").ToString
+                                                        If Not (FormTemplate.CampiFatti.Contains(campoNC)) Then
                                                             Dim riga = righe2.NewRow
                                                             riga("tipooggetto") = "Field name ->"
-                                                            riga("termine") = ccd
-                                                            riga("valore") = ccd
+                                                            riga("termine") = campoNC
+                                                            riga("valore") = campoNC
                                                             riga("tabella") = ""
                                                             riga("traduzione") = ""
                                                             riga("tipo") = TipOggetto.NomeCampo
                                                             riga("gguid") = ""
                                                             riga("nn") = 0
                                                             righe2.Rows.Add(riga)
-                                                            FormTemplate.CampiFatti.Add(ccd)
+                                                            FormTemplate.CampiFatti.Add(campoNC)
                                                         End If
                                                     End If
                                                 End If
@@ -1320,8 +1319,8 @@ Partial Module MMain
                                 End Try
                             End If
                             ' Mobile schemes add a permission row, a "Scheme mobile name" term,
-                            ' their table and their layout terms. The block at 1617 adds a second
-                            ' row for the same entry, typed NomeSchema.
+                            ' their table and their layout terms. A later so_schemesmo block adds a
+                            ' second row for the same entry, typed NomeSchema.
                             If xx("tablename").ToString = "so_schemesmo" Then
                                 Try
                                     Dim dict As Dictionary(Of String, Object) = JsonConvert.DeserializeObject(Of Dictionary(Of String, Object))(xx("cvalues").ToString)
@@ -1414,8 +1413,8 @@ Partial Module MMain
                                                 FormTemplate.EtichetteColonneFatte.Add(dict3("LAB2").ToString)
                                             End If
                                             ' STYLE holds JSON text. Here pho is listed whenever
-                                            ' the key exists, even when it is empty, unlike at
-                                            ' 739.
+                                            ' the key exists, even when it is empty, unlike in
+                                            ' the fields pass.
                                             If dict3.TryGetValue("STYLE", Nothing) Then
                                                 Dim dict4 As Dictionary(Of String, Object) = JsonConvert.DeserializeObject(Of Dictionary(Of String, Object))(dict3("STYLE").ToString)
                                                 ' No duplicate check applies to placeholder terms.
@@ -1446,10 +1445,10 @@ Partial Module MMain
                                     ' cvalues and its nested param are both JSON text, so each is
                                     ' parsed in turn.
                                     Dim dizionarioFormato = JsonConvert.DeserializeObject(Of Dictionary(Of String, Object))(dict("param").ToString)
-                                    For Each b1 As JObject In dizionarioFormato("WIDGET")
-                                        Dim ciccio1 As JObject = b1("PARAM")
-                                        If ciccio1.TryGetValue("SERIES", Nothing) Then
-                                            For Each dat As JObject In ciccio1("SERIES")
+                                    For Each widget As JObject In dizionarioFormato("WIDGET")
+                                        Dim parametriWidget As JObject = widget("PARAM")
+                                        If parametriWidget.TryGetValue("SERIES", Nothing) Then
+                                            For Each dat As JObject In parametriWidget("SERIES")
                                                 For a = 1 To 2
                                                     Dim campo As String = ""
                                                     If a = 1 Then campo = "CDATE"
@@ -1472,28 +1471,28 @@ Partial Module MMain
                                                 Next
                                             Next
                                         End If
-                                        If ciccio1.TryGetValue("TABLE", Nothing) Then
-                                            If Not (FormTemplate.TabelleFatte.Contains(ciccio1("TABLE").ToString)) And ciccio1("TABLE").ToString <> "" Then
+                                        If parametriWidget.TryGetValue("TABLE", Nothing) Then
+                                            If Not (FormTemplate.TabelleFatte.Contains(parametriWidget("TABLE").ToString)) And parametriWidget("TABLE").ToString <> "" Then
                                                 Dim riga As DataRow = righe2.NewRow
                                                 riga("tipooggetto") = "Table name ->"
-                                                riga("termine") = ciccio1("TABLE").ToString
-                                                riga("valore") = ciccio1("TABLE").ToString
-                                                riga("tabella") = ciccio1("TABLE").ToString
+                                                riga("termine") = parametriWidget("TABLE").ToString
+                                                riga("valore") = parametriWidget("TABLE").ToString
+                                                riga("tabella") = parametriWidget("TABLE").ToString
                                                 riga("traduzione") = ""
                                                 riga("tipo") = TipOggetto.NomeTabella
                                                 riga("gguid") = ""
                                                 riga("nn") = 0
                                                 righe2.Rows.Add(riga)
-                                                FormTemplate.TabelleFatte.Add(ciccio1("TABLE").ToString)
+                                                FormTemplate.TabelleFatte.Add(parametriWidget("TABLE").ToString)
                                             End If
                                         End If
                                         ' CTEXT and TITLE are listed every time they occur, with
                                         ' no duplicate check.
-                                        If ciccio1.TryGetValue("CTEXT", Nothing) Then
+                                        If parametriWidget.TryGetValue("CTEXT", Nothing) Then
                                             Dim riga As DataRow = righe2.NewRow
                                             riga("tipooggetto") = "Text Dashboard"
-                                            riga("termine") = ciccio1("CTEXT").ToString
-                                            riga("valore") = ciccio1("CTEXT").ToString
+                                            riga("termine") = parametriWidget("CTEXT").ToString
+                                            riga("valore") = parametriWidget("CTEXT").ToString
                                             riga("tabella") = ""
                                             riga("traduzione") = ""
                                             riga("tipo") = TipOggetto.TestiDashboard
@@ -1501,11 +1500,11 @@ Partial Module MMain
                                             riga("nn") = 0
                                             righe2.Rows.Add(riga)
                                         End If
-                                        If ciccio1.TryGetValue("TITLE", Nothing) Then
+                                        If parametriWidget.TryGetValue("TITLE", Nothing) Then
                                             Dim riga As DataRow = righe2.NewRow
                                             riga("tipooggetto") = "Title Dashboard"
-                                            riga("termine") = ciccio1("TITLE").ToString
-                                            riga("valore") = ciccio1("TITLE").ToString
+                                            riga("termine") = parametriWidget("TITLE").ToString
+                                            riga("valore") = parametriWidget("TITLE").ToString
                                             riga("tabella") = ""
                                             riga("traduzione") = ""
                                             riga("tipo") = TipOggetto.TestiDashboard
@@ -1519,19 +1518,19 @@ Partial Module MMain
                                             Dim campo As String = ""
                                             If a = 1 Then campo = "CDATE"
                                             If a = 2 Then campo = "CNUMBER"
-                                            If ciccio1.TryGetValue(campo, Nothing) Then
-                                                If Not (FormTemplate.CampiFatti.Contains(NPAR(ciccio1(campo)))) And ciccio1(campo).ToString <> "" Then
+                                            If parametriWidget.TryGetValue(campo, Nothing) Then
+                                                If Not (FormTemplate.CampiFatti.Contains(NPAR(parametriWidget(campo)))) And parametriWidget(campo).ToString <> "" Then
                                                     Dim riga As DataRow = righe2.NewRow
                                                     riga("tipooggetto") = "Field name ->"
-                                                    riga("termine") = NPAR(ciccio1(campo))
-                                                    riga("valore") = NPAR(ciccio1(campo))
+                                                    riga("termine") = NPAR(parametriWidget(campo))
+                                                    riga("valore") = NPAR(parametriWidget(campo))
                                                     riga("tabella") = ""
                                                     riga("traduzione") = ""
                                                     riga("tipo") = TipOggetto.NomeCampo
                                                     riga("gguid") = ""
                                                     riga("nn") = 0
                                                     righe2.Rows.Add(riga)
-                                                    FormTemplate.CampiFatti.Add(NPAR(ciccio1(campo)))
+                                                    FormTemplate.CampiFatti.Add(NPAR(parametriWidget(campo)))
                                                 End If
                                             End If
                                         Next
@@ -1608,16 +1607,16 @@ Partial Module MMain
                                     ' A form of type 1 keeps per-user dashboards under USERS. Each
                                     ' one is scanned like an so_dashboard entry.
                                     If dict("formtype") = 1 AndAlso Not IsNothing(diz2) AndAlso diz2.ContainsKey("USERS") Then
-                                        Dim io1 As JObject = diz2("USERS")
+                                        Dim utenti As JObject = diz2("USERS")
                                         ' Every property name under USERS is a key whose value
                                         ' holds a WIDGET array.
-                                        For Each io2 As JProperty In io1.Children()
-                                            Dim valore = io2.Name
-                                            Dim uuy As JObject = diz2("USERS")(valore)
-                                            For Each b1 As JObject In uuy("WIDGET")
-                                                Dim ciccio1 As JObject = b1("PARAM")
-                                                If ciccio1.TryGetValue("SERIES", Nothing) Then
-                                                    For Each dat As JObject In ciccio1("SERIES")
+                                        For Each utente As JProperty In utenti.Children()
+                                            Dim valore = utente.Name
+                                            Dim dashboardUtente As JObject = diz2("USERS")(valore)
+                                            For Each widget As JObject In dashboardUtente("WIDGET")
+                                                Dim parametriWidget As JObject = widget("PARAM")
+                                                If parametriWidget.TryGetValue("SERIES", Nothing) Then
+                                                    For Each dat As JObject In parametriWidget("SERIES")
                                                         For a = 1 To 2
                                                             Dim campo As String = ""
                                                             If a = 1 Then campo = "CDATE"
@@ -1640,26 +1639,26 @@ Partial Module MMain
                                                         Next
                                                     Next
                                                 End If
-                                                If ciccio1.TryGetValue("TABLE", Nothing) Then
-                                                    If Not (FormTemplate.TabelleFatte.Contains(ciccio1("TABLE").ToString)) And ciccio1("TABLE").ToString <> "" Then
+                                                If parametriWidget.TryGetValue("TABLE", Nothing) Then
+                                                    If Not (FormTemplate.TabelleFatte.Contains(parametriWidget("TABLE").ToString)) And parametriWidget("TABLE").ToString <> "" Then
                                                         riga = righe2.NewRow
                                                         riga("tipooggetto") = "Table name ->"
-                                                        riga("termine") = ciccio1("TABLE").ToString
-                                                        riga("valore") = ciccio1("TABLE").ToString
-                                                        riga("tabella") = ciccio1("TABLE").ToString
+                                                        riga("termine") = parametriWidget("TABLE").ToString
+                                                        riga("valore") = parametriWidget("TABLE").ToString
+                                                        riga("tabella") = parametriWidget("TABLE").ToString
                                                         riga("traduzione") = ""
                                                         riga("tipo") = TipOggetto.NomeTabella
                                                         riga("gguid") = ""
                                                         riga("nn") = 0
                                                         righe2.Rows.Add(riga)
-                                                        FormTemplate.TabelleFatte.Add(ciccio1("TABLE").ToString)
+                                                        FormTemplate.TabelleFatte.Add(parametriWidget("TABLE").ToString)
                                                     End If
                                                 End If
-                                                If ciccio1.TryGetValue("CTEXT", Nothing) Then
+                                                If parametriWidget.TryGetValue("CTEXT", Nothing) Then
                                                     riga = righe2.NewRow
                                                     riga("tipooggetto") = "Text Dashboard"
-                                                    riga("termine") = ciccio1("CTEXT").ToString
-                                                    riga("valore") = ciccio1("CTEXT").ToString
+                                                    riga("termine") = parametriWidget("CTEXT").ToString
+                                                    riga("valore") = parametriWidget("CTEXT").ToString
                                                     riga("tabella") = ""
                                                     riga("traduzione") = ""
                                                     riga("tipo") = TipOggetto.TestiDashboard
@@ -1667,11 +1666,11 @@ Partial Module MMain
                                                     riga("nn") = 0
                                                     righe2.Rows.Add(riga)
                                                 End If
-                                                If ciccio1.TryGetValue("TITLE", Nothing) Then
+                                                If parametriWidget.TryGetValue("TITLE", Nothing) Then
                                                     riga = righe2.NewRow
                                                     riga("tipooggetto") = "Text Dashboard"
-                                                    riga("termine") = ciccio1("TITLE").ToString
-                                                    riga("valore") = ciccio1("TITLE").ToString
+                                                    riga("termine") = parametriWidget("TITLE").ToString
+                                                    riga("valore") = parametriWidget("TITLE").ToString
                                                     riga("tabella") = ""
                                                     riga("traduzione") = ""
                                                     riga("tipo") = TipOggetto.TestiDashboard
@@ -1683,19 +1682,19 @@ Partial Module MMain
                                                     Dim campo As String = ""
                                                     If a = 1 Then campo = "CDATE"
                                                     If a = 2 Then campo = "CNUMBER"
-                                                    If ciccio1.TryGetValue(campo, Nothing) Then
-                                                        If Not (FormTemplate.CampiFatti.Contains(NPAR(ciccio1(campo)))) And ciccio1(campo).ToString <> "" Then
+                                                    If parametriWidget.TryGetValue(campo, Nothing) Then
+                                                        If Not (FormTemplate.CampiFatti.Contains(NPAR(parametriWidget(campo)))) And parametriWidget(campo).ToString <> "" Then
                                                             riga = righe2.NewRow
                                                             riga("tipooggetto") = "Field name ->"
-                                                            riga("termine") = NPAR(ciccio1(campo))
-                                                            riga("valore") = NPAR(ciccio1(campo))
+                                                            riga("termine") = NPAR(parametriWidget(campo))
+                                                            riga("valore") = NPAR(parametriWidget(campo))
                                                             riga("tabella") = ""
                                                             riga("traduzione") = ""
                                                             riga("tipo") = TipOggetto.NomeCampo
                                                             riga("gguid") = ""
                                                             riga("nn") = 0
                                                             righe2.Rows.Add(riga)
-                                                            FormTemplate.CampiFatti.Add(NPAR(ciccio1(campo)))
+                                                            FormTemplate.CampiFatti.Add(NPAR(parametriWidget(campo)))
                                                         End If
                                                     End If
                                                 Next
@@ -1712,7 +1711,7 @@ Partial Module MMain
                             ' The allocator, counter, archive, constant, list, print, scheme and
                             ' report blocks each read one name from cvalues. From so_archives on,
                             ' there is no inner Try, so a failure there falls to the per-entry Try
-                            ' at 936.
+                            ' of this pass.
                             If xx("tablename").ToString = "so_allocators" Then
                                 Try
                                     Dim dict As Dictionary(Of String, Object) = JsonConvert.DeserializeObject(Of Dictionary(Of String, Object))(xx("cvalues").ToString)
@@ -1809,7 +1808,7 @@ Partial Module MMain
 
                             End If
                             ' The print name and its table are added here, separately from the
-                            ' layout scan at 970.
+                            ' layout scan above.
                             If xx("tablename").ToString = "so_prints" Then
                                 Dim dict As Dictionary(Of String, Object) = JsonConvert.DeserializeObject(Of Dictionary(Of String, Object))(xx("cvalues").ToString)
                                 Dim riga = righe2.NewRow
@@ -2110,12 +2109,12 @@ Partial Module MMain
                 ' The files in PercorsoTemp are indexed by the NomeFile part returned by
                 ' SmontaPercorso, and that part is matched against each entry's gguidrif.
                 Dim files1() As String = Directory.GetFiles(PercorsoTemp)
-                Dim obv As New Dictionary(Of String, String)
+                Dim fileTemp As New Dictionary(Of String, String)
                 For Each file In files1
                     Dim ff As DatPercorsoFile = SmontaPercorso(file)
                     ' When two temporary files share a NomeFile, the first one found wins.
-                    If Not obv.ContainsKey(ff.NomeFile) Then
-                        obv.Add(ff.NomeFile, ff.NomeFileCompleto)
+                    If Not fileTemp.ContainsKey(ff.NomeFile) Then
+                        fileTemp.Add(ff.NomeFile, ff.NomeFileCompleto)
                     End If
                 Next
                 ' Each file entry has its own Try, so one malformed entry skips only that file.
@@ -2124,17 +2123,17 @@ Partial Module MMain
                     Try
                         ' An entry whose file is not in the temporary folder is skipped, and it is
                         ' neither copied nor listed.
-                        If obv.ContainsKey(ff("gguidrif").ToString) Then
+                        If fileTemp.ContainsKey(ff("gguidrif").ToString) Then
                             ' File.Copy without the overwrite flag throws when the target exists,
                             ' so any older copy is deleted first. PercorsoFile and PercorsoTemp
                             ' are joined to file names by plain concatenation, so both must end
                             ' with a path separator.
-                            If File.Exists(PercorsoFile + obv(ff("gguidrif").ToString)) Then File.Delete(PercorsoFile + obv(ff("gguidrif").ToString))
-                            If File.Exists(PercorsoTemp + obv(ff("gguidrif").ToString)) Then
+                            If File.Exists(PercorsoFile + fileTemp(ff("gguidrif").ToString)) Then File.Delete(PercorsoFile + fileTemp(ff("gguidrif").ToString))
+                            If File.Exists(PercorsoTemp + fileTemp(ff("gguidrif").ToString)) Then
                                 ' The copy happens before the entry's keys are read. A missing
                                 ' required key raises after the copy, which leaves the file in
                                 ' PercorsoFile but not listed in ElencoFile.
-                                File.Copy(PercorsoTemp + obv(ff("gguidrif").ToString), PercorsoFile + obv(ff("gguidrif").ToString))
+                                File.Copy(PercorsoTemp + fileTemp(ff("gguidrif").ToString), PercorsoFile + fileTemp(ff("gguidrif").ToString))
                                 Dim jj As New Dictionary(Of String, Object)
                                 ' Optional keys take these defaults: gguid "", tid 0, uta "", ut
                                 ' "" and arc 0. tid is read as a Double, and arc and type as
@@ -2154,7 +2153,7 @@ Partial Module MMain
                                 jj.Add("filename", ff("filename").ToString)
                                 ' xxx holds the full path of the copied file in the working
                                 ' folder.
-                                jj.Add("xxx", PercorsoFile + obv(ff("gguidrif").ToString))
+                                jj.Add("xxx", PercorsoFile + fileTemp(ff("gguidrif").ToString))
                                 FormTemplate.ElencoFile.Add(jj)
                             End If
                         End If
