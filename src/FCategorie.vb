@@ -1,12 +1,12 @@
 ''' <summary>
 ''' Edits the permission categories of FormTemplate.Permessi: existing categories can be renamed
-''' and new ones added with the next free bit value. On OK, p maps every bit value to
+''' and new ones added with the next free bit value. On OK, Categorie maps every bit value to
 ''' {new name, old name}; a new category has its own name as old name.
 ''' </summary>
 Friend Class FCategorie
 
     Public FormTemplate As FTemplate
-    Public p As New Dictionary(Of Double, List(Of String))
+    Public Categorie As New Dictionary(Of Double, List(Of String))
     ''' <summary>
     ''' Stays True unless the dialog is closed with OK.
     ''' </summary>
@@ -67,7 +67,7 @@ Friend Class FCategorie
                 If Vecchio = "" Then Vecchio = Nome
                 Risultato.Add(Riga("valore"), New List(Of String) From {Nome, Vecchio})
             Next
-            p = Risultato
+            Categorie = Risultato
             ChiusoConX = False
             Close()
         Catch ex As Exception

@@ -141,7 +141,7 @@ Partial Friend Class FTemplate
             ' with no match idtemplate stays 0.
             For Each s In SuperSemi
                 If s(1) = Label1.Text Then
-                    idtemplate = s(0) : Dim nomef As String = s(1) : Dim nomet As String = s(2) : Exit For
+                    idtemplate = s(0) : Exit For
                 End If
             Next
 
@@ -226,12 +226,12 @@ Partial Friend Class FTemplate
 
     Private Sub AccordionControl2_ElementClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.Navigation.ElementClickEventArgs) Handles AccordionControl2.ElementClick
 
-        For Each aceit In AccordionControl2.Elements
+        For Each elemento In AccordionControl2.Elements
             ' Pressed and Hovered fonts are built from the Normal font, so all three states share
             ' its name and size.
-            aceit.Appearance.Normal.Font = New Font(aceit.Appearance.Normal.Font.Name, aceit.Appearance.Normal.Font.Size, FontStyle.Regular)
-            aceit.Appearance.Pressed.Font = New Font(aceit.Appearance.Normal.Font.Name, aceit.Appearance.Normal.Font.Size, FontStyle.Regular)
-            aceit.Appearance.Hovered.Font = New Font(aceit.Appearance.Normal.Font.Name, aceit.Appearance.Normal.Font.Size, FontStyle.Regular)
+            elemento.Appearance.Normal.Font = New Font(elemento.Appearance.Normal.Font.Name, elemento.Appearance.Normal.Font.Size, FontStyle.Regular)
+            elemento.Appearance.Pressed.Font = New Font(elemento.Appearance.Normal.Font.Name, elemento.Appearance.Normal.Font.Size, FontStyle.Regular)
+            elemento.Appearance.Hovered.Font = New Font(elemento.Appearance.Normal.Font.Name, elemento.Appearance.Normal.Font.Size, FontStyle.Regular)
         Next
 
         ' After every element has been reset to regular, only the clicked element is shown in
@@ -262,10 +262,10 @@ Partial Friend Class FTemplate
 
 
         ' Same single-bold selection scheme as the script list.
-        For Each aceit In AccordionControl1.Elements
-            aceit.Appearance.Normal.Font = New Font(aceit.Appearance.Normal.Font.Name, aceit.Appearance.Normal.Font.Size, FontStyle.Regular)
-            aceit.Appearance.Pressed.Font = New Font(aceit.Appearance.Normal.Font.Name, aceit.Appearance.Normal.Font.Size, FontStyle.Regular)
-            aceit.Appearance.Hovered.Font = New Font(aceit.Appearance.Normal.Font.Name, aceit.Appearance.Normal.Font.Size, FontStyle.Regular)
+        For Each elemento In AccordionControl1.Elements
+            elemento.Appearance.Normal.Font = New Font(elemento.Appearance.Normal.Font.Name, elemento.Appearance.Normal.Font.Size, FontStyle.Regular)
+            elemento.Appearance.Pressed.Font = New Font(elemento.Appearance.Normal.Font.Name, elemento.Appearance.Normal.Font.Size, FontStyle.Regular)
+            elemento.Appearance.Hovered.Font = New Font(elemento.Appearance.Normal.Font.Name, elemento.Appearance.Normal.Font.Size, FontStyle.Regular)
         Next
 
         e.Element.Appearance.Normal.Font = New Font(e.Element.Appearance.Normal.Font.Name, e.Element.Appearance.Normal.Font.Size, FontStyle.Bold)
@@ -280,7 +280,7 @@ Partial Friend Class FTemplate
             Dim g As Dictionary(Of String, Object) = StampaAttuale.Tag(1)
             If g.ContainsKey("blocchi") Then
 
-                Dim tel As Integer = 0
+                Dim indice As Integer = 0
                 ' Editors the print has no block for stay empty and disabled.
                 For i As Integer = 0 To Blocchi.Count - 1
                     Blocchi(i).Testo.ResetContents() : Blocchi(i).Testo.Enabled = False
@@ -291,10 +291,10 @@ Partial Friend Class FTemplate
                     ' Each "corpo" holds a layout in the editor's internal format, encoded as
                     ' Base64.
                     Dim mm As Byte() = Convert.FromBase64String(b("corpo").ToString)
-                    Blocchi(tel).Testo.ResetContents()
-                    Blocchi(tel).Testo.Load(mm, BinaryStreamType.InternalFormat)
-                    Blocchi(tel).Testo.Enabled = True
-                    tel = tel + 1
+                    Blocchi(indice).Testo.ResetContents()
+                    Blocchi(indice).Testo.Load(mm, BinaryStreamType.InternalFormat)
+                    Blocchi(indice).Testo.Enabled = True
+                    indice = indice + 1
                 Next
                 BarButtonItem6.Enabled = True
                 BarButtonItem2.Enabled = True
@@ -337,14 +337,14 @@ Partial Friend Class FTemplate
 
         Try
             Dim g As Dictionary(Of String, Object) = StampaAttuale.Tag(1)
-            Dim tel As Integer = 0
+            Dim indice As Integer = 0
             ' The saved layouts are written back into the same JObjects that Tag(1) holds, in the
             ' same positional order used when loading.
             For Each b As JObject In g("blocchi")
                 Dim mm(0) As Byte
-                Blocchi(tel).Testo.Save(mm, BinaryStreamType.InternalFormat)
+                Blocchi(indice).Testo.Save(mm, BinaryStreamType.InternalFormat)
                 b("corpo") = System.Convert.ToBase64String(mm)
-                tel = tel + 1
+                indice = indice + 1
             Next
             StampaAttuale.Tag(1) = g
 

@@ -33,8 +33,8 @@ Partial Friend Class FTemplate
             Dim listadaeliminare As New List(Of DataRow)
             ' The bound includes RowCount itself, one past the last row index. The IsNothing test
             ' skips every index that yields no DataRow.
-            For Totale As Integer = 0 To Me.GridView3.RowCount
-                Dim dr As DataRow = Me.GridView3.GetDataRow(Totale)
+            For I As Integer = 0 To Me.GridView3.RowCount
+                Dim dr As DataRow = Me.GridView3.GetDataRow(I)
                 If Not IsNothing(dr) AndAlso dr.Item("elimina") = True Then
                     listadaeliminare.Add(dr)
                 End If
@@ -73,8 +73,8 @@ Partial Friend Class FTemplate
 
             Dim jsonDz As Dictionary(Of String, Object) = Newtonsoft.Json.JsonConvert.DeserializeObject(Of Dictionary(Of String, Object))(Newtonsoft.Json.JsonConvert.SerializeObject(Template))
             Dim listadaeliminare As New List(Of DataRow)
-            For Totale As Integer = 0 To Me.GridView4.RowCount
-                Dim dr As DataRow = Me.GridView4.GetDataRow(Totale)
+            For I As Integer = 0 To Me.GridView4.RowCount
+                Dim dr As DataRow = Me.GridView4.GetDataRow(I)
                 If Not IsNothing(dr) AndAlso dr.Item("elimina") = True Then
                     listadaeliminare.Add(dr)
                 End If
@@ -110,8 +110,8 @@ Partial Friend Class FTemplate
 
             Dim jsonDz As Dictionary(Of String, Object) = Newtonsoft.Json.JsonConvert.DeserializeObject(Of Dictionary(Of String, Object))(Newtonsoft.Json.JsonConvert.SerializeObject(Template))
             Dim listadaeliminare As New List(Of DataRow)
-            For Totale As Integer = 0 To Me.GridView5.RowCount
-                Dim dr As DataRow = Me.GridView5.GetDataRow(Totale)
+            For I As Integer = 0 To Me.GridView5.RowCount
+                Dim dr As DataRow = Me.GridView5.GetDataRow(I)
                 If Not IsNothing(dr) AndAlso dr.Item("elimina") = True Then
                     listadaeliminare.Add(dr)
                 End If
@@ -151,8 +151,8 @@ Partial Friend Class FTemplate
             Dim dtt As DataTable = GridControl3.DataSource
             ' Only rows the view exposes are inverted. Indexes without a DataRow, including the
             ' one equal to RowCount, are skipped.
-            For Totale As Integer = 0 To Me.GridView3.RowCount
-                Dim dr As DataRow = Me.GridView3.GetDataRow(Totale)
+            For I As Integer = 0 To Me.GridView3.RowCount
+                Dim dr As DataRow = Me.GridView3.GetDataRow(I)
                 If Not IsNothing(dr) Then
                     dr.Item("elimina") = Not dr.Item("elimina")
                 End If
@@ -171,8 +171,8 @@ Partial Friend Class FTemplate
             Me.GridView4.PostEditor()
             Me.GridView4.BeginDataUpdate()
             Dim dtt As DataTable = GridControl4.DataSource
-            For Totale As Integer = 0 To Me.GridView4.RowCount
-                Dim dr As DataRow = Me.GridView4.GetDataRow(Totale)
+            For I As Integer = 0 To Me.GridView4.RowCount
+                Dim dr As DataRow = Me.GridView4.GetDataRow(I)
                 If Not IsNothing(dr) Then
                     dr.Item("elimina") = Not dr.Item("elimina")
                 End If
@@ -191,8 +191,8 @@ Partial Friend Class FTemplate
             Me.GridView5.PostEditor()
             Me.GridView5.BeginDataUpdate()
             Dim dtt As DataTable = GridControl5.DataSource
-            For Totale As Integer = 0 To Me.GridView5.RowCount
-                Dim dr As DataRow = Me.GridView5.GetDataRow(Totale)
+            For I As Integer = 0 To Me.GridView5.RowCount
+                Dim dr As DataRow = Me.GridView5.GetDataRow(I)
                 If Not IsNothing(dr) Then
                     dr.Item("elimina") = Not dr.Item("elimina")
                 End If

@@ -23,12 +23,12 @@ Partial Class FTemplate
             ' current print's queries.
             DT.Rows.Clear()
 
-            For Each DesQue As JObject In CaricoAttuale("stringhesql")
+            For Each SQuery As JObject In CaricoAttuale("stringhesql")
                 Dim NewRow As DataRow = DT.NewRow
-                NewRow("copy") = CInt(DesQue("copy"))
-                NewRow("id") = CInt(DesQue("id"))
-                NewRow("stringasql") = DesQue("stringasql").ToString
-                NewRow("tablename") = DesQue("tablename").ToString
+                NewRow("copy") = CInt(SQuery("copy"))
+                NewRow("id") = CInt(SQuery("id"))
+                NewRow("stringasql") = SQuery("stringasql").ToString
+                NewRow("tablename") = SQuery("tablename").ToString
 
                 DT.Rows.Add(NewRow)
             Next

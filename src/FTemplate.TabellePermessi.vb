@@ -75,34 +75,34 @@ Partial Class FTemplate
 
             Errore.reset()
 
-            Dim chiu As DialogResult
-            Dim fileName As SaveFileDialog = New SaveFileDialog()
+            Dim Risposta As DialogResult
+            Dim SaveDia As SaveFileDialog = New SaveFileDialog()
 
-            fileName.Filter = "Excel Workbook (*.xlsx)|*.xlsx|Excel Workbook 97-2003 (*.xls)|*.xls|Web Page (*.html)|*.html|PDF (*.pdf)|*.pdf|CSV File (*.csv)|*.csv"
-            fileName.Title = "Select file name"
-            fileName.CheckPathExists = True
-            fileName.FileName = t.Text
+            SaveDia.Filter = "Excel Workbook (*.xlsx)|*.xlsx|Excel Workbook 97-2003 (*.xls)|*.xls|Web Page (*.html)|*.html|PDF (*.pdf)|*.pdf|CSV File (*.csv)|*.csv"
+            SaveDia.Title = "Select file name"
+            SaveDia.CheckPathExists = True
+            SaveDia.FileName = t.Text
 
-            chiu = fileName.ShowDialog()
+            Risposta = SaveDia.ShowDialog()
 
-            If fileName.FileName = "" Or chiu <> DialogResult.OK Then
+            If SaveDia.FileName = "" Or Risposta <> DialogResult.OK Then
                 Exit Sub
             End If
 
             ' The format follows the typed extension, not the chosen filter. The check is
             ' case-insensitive, and an unlisted extension only shows an error.
-            Select Case UCase(SmontaPercorso(fileName.FileName).EstensioneFile)
+            Select Case UCase(SmontaPercorso(SaveDia.FileName).EstensioneFile)
                 Case "XLSX"
-                    gv.ExportToXlsx(fileName.FileName)
+                    gv.ExportToXlsx(SaveDia.FileName)
                 Case "XLS"
-                    gv.ExportToXls(fileName.FileName)
+                    gv.ExportToXls(SaveDia.FileName)
                 Case "HTML"
-                    gv.ExportToHtml(fileName.FileName)
+                    gv.ExportToHtml(SaveDia.FileName)
                 Case "PDF"
-                    gv.ExportToPdf(fileName.FileName)
+                    gv.ExportToPdf(SaveDia.FileName)
                 Case "CSV"
                     ' The CSV file uses a semicolon as the separator.
-                    gv.ExportToText(fileName.FileName, ";")
+                    gv.ExportToText(SaveDia.FileName, ";")
                 Case Else
                     FM.VisualizzaErrore("Exporting format not recognized!")
             End Select
@@ -131,12 +131,12 @@ Partial Class FTemplate
             GridView7.BeginDataUpdate()
 
             Dim datir As DataTable = GridControl7.DataSource
-            Dim chiavi As New List(Of Double)(frmcat.p.Keys)
+            Dim chiavi As New List(Of Double)(frmcat.Categorie.Keys)
 
             For Each r As DataRow In datir.Rows()
                 ' An empty value takes the name the dialog gave the 0 category.
                 If r.Item("valore") = "" Then
-                    r.Item("valore") = frmcat.p(0).Item(0)
+                    r.Item("valore") = frmcat.Categorie(0).Item(0)
                 Else
                     Dim nvl As String = ""
                     ' Each name matching Item(1) of an entry is replaced by that entry's Item(0).
@@ -146,8 +146,8 @@ Partial Class FTemplate
                         it = Trim(it)
 
                         For Each k As Double In chiavi
-                            If frmcat.p(k).Item(1) = it Then
-                                nvl = nvl & frmcat.p(k).Item(0) & ", "
+                            If frmcat.Categorie(k).Item(1) = it Then
+                                nvl = nvl & frmcat.Categorie(k).Item(0) & ", "
                             End If
                         Next
 
@@ -158,7 +158,7 @@ Partial Class FTemplate
                         nvl = Mid(nvl, 1, Len(nvl) - 2)
                         r.Item("valore") = nvl
                     Else
-                        r.Item("valore") = frmcat.p(0).Item(0)
+                        r.Item("valore") = frmcat.Categorie(0).Item(0)
                     End If
                 End If
             Next
@@ -166,9 +166,9 @@ Partial Class FTemplate
             'Codice per aggiornare le Categorie
             For Each k As Double In chiavi
                 If Permessi.ContainsKey(k) Then
-                    Permessi(k) = frmcat.p(k).Item(0)
+                    Permessi(k) = frmcat.Categorie(k).Item(0)
                 Else
-                    Permessi.Add(k, frmcat.p(k).Item(0))
+                    Permessi.Add(k, frmcat.Categorie(k).Item(0))
                 End If
             Next
 

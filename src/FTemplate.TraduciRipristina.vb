@@ -139,9 +139,9 @@ Partial Friend Class FTemplate
     Private Sub GridView3_DoubleClick(sender As Object, e As EventArgs) Handles GridView3.DoubleClick
         Dim ea = CType(e, DXMouseEventArgs)
         Dim gv = CType(sender, DevExpress.XtraGrid.Views.Grid.GridView)
-        Dim info As GridHitInfo = gv.CalcHitInfo(CType(ea, MouseEventArgs).Location)
+        Dim info As GridHitInfo = gv.CalcHitInfo(ea.Location)
         ' Only a left-button double-click on a cell opens the JSON view.
-        If info.InRowCell AndAlso CType(ea, MouseEventArgs).Button = MouseButtons.Left Then
+        If info.InRowCell AndAlso ea.Button = MouseButtons.Left Then
             ' The filter row is skipped so typing a filter never opens the JSON view.
             If GridView3.IsFilterRow(info.RowHandle) Then
                 Exit Sub
@@ -159,8 +159,8 @@ Partial Friend Class FTemplate
     Private Sub GridView4_DoubleClick(sender As Object, e As EventArgs) Handles GridView4.DoubleClick
         Dim ea = CType(e, DXMouseEventArgs)
         Dim gv = CType(sender, DevExpress.XtraGrid.Views.Grid.GridView)
-        Dim info As GridHitInfo = gv.CalcHitInfo(CType(ea, MouseEventArgs).Location)
-        If info.InRowCell AndAlso CType(ea, MouseEventArgs).Button = MouseButtons.Left Then
+        Dim info As GridHitInfo = gv.CalcHitInfo(ea.Location)
+        If info.InRowCell AndAlso ea.Button = MouseButtons.Left Then
             If GridView4.IsFilterRow(info.RowHandle) Then
                 Exit Sub
             End If
@@ -176,8 +176,8 @@ Partial Friend Class FTemplate
     Private Sub GridView5_DoubleClick(sender As Object, e As EventArgs) Handles GridView5.DoubleClick
         Dim ea = CType(e, DXMouseEventArgs)
         Dim gv = CType(sender, DevExpress.XtraGrid.Views.Grid.GridView)
-        Dim info As GridHitInfo = gv.CalcHitInfo(CType(ea, MouseEventArgs).Location)
-        If info.InRowCell AndAlso CType(ea, MouseEventArgs).Button = MouseButtons.Left Then
+        Dim info As GridHitInfo = gv.CalcHitInfo(ea.Location)
+        If info.InRowCell AndAlso ea.Button = MouseButtons.Left Then
             If GridView5.IsFilterRow(info.RowHandle) Then
                 Exit Sub
             End If
@@ -361,10 +361,10 @@ Partial Friend Class FTemplate
                                         ' objects, so the same values with properties in a
                                         ' different order, or numbers typed differently, count as
                                         ' a difference (ccompa 2).
-                                        Dim vtoxt As Newtonsoft.Json.Linq.JObject = Newtonsoft.Json.JsonConvert.DeserializeObject(Of Newtonsoft.Json.Linq.JObject)(CStr(r("corpo")))
-                                        toglichiavi(vtoxt)
+                                        Dim corpoLocale As Newtonsoft.Json.Linq.JObject = Newtonsoft.Json.JsonConvert.DeserializeObject(Of Newtonsoft.Json.Linq.JObject)(CStr(r("corpo")))
+                                        toglichiavi(corpoLocale)
                                         Dim TestoUno As String = Newtonsoft.Json.JsonConvert.SerializeObject(v)
-                                        Dim TestoDue As String = Newtonsoft.Json.JsonConvert.SerializeObject(vtoxt)
+                                        Dim TestoDue As String = Newtonsoft.Json.JsonConvert.SerializeObject(corpoLocale)
                                         ' Codes: 1 equal, 2 different, 3 table name differs; 0
                                         ' stays for no official counterpart.
                                         If TestoUno = TestoDue Then
@@ -393,10 +393,10 @@ Partial Friend Class FTemplate
                             For Each r As DataRow In campi.Rows
                                 If r.RowState <> DataRowState.Deleted Then
                                     If r("gguid") = v("gguid").ToString Then
-                                        Dim vtoxt As Newtonsoft.Json.Linq.JObject = Newtonsoft.Json.JsonConvert.DeserializeObject(Of Newtonsoft.Json.Linq.JObject)(CStr(r("corpo")))
-                                        toglichiavi(vtoxt)
+                                        Dim corpoLocale As Newtonsoft.Json.Linq.JObject = Newtonsoft.Json.JsonConvert.DeserializeObject(Of Newtonsoft.Json.Linq.JObject)(CStr(r("corpo")))
+                                        toglichiavi(corpoLocale)
                                         Dim TestoUno As String = Newtonsoft.Json.JsonConvert.SerializeObject(v)
-                                        Dim TestoDue As String = Newtonsoft.Json.JsonConvert.SerializeObject(vtoxt)
+                                        Dim TestoDue As String = Newtonsoft.Json.JsonConvert.SerializeObject(corpoLocale)
                                         ' Fields only get ccompa; scompa stays as reset above.
                                         If TestoUno = TestoDue Then
                                             r("ccompa") = 1
@@ -416,10 +416,10 @@ Partial Friend Class FTemplate
                             For Each r As DataRow In righe.Rows
                                 If r.RowState <> DataRowState.Deleted Then
                                     If r("gguid") = v("gguid").ToString Then
-                                        Dim vtoxt As Newtonsoft.Json.Linq.JObject = Newtonsoft.Json.JsonConvert.DeserializeObject(Of Newtonsoft.Json.Linq.JObject)(CStr(r("corpo")))
-                                        toglichiavi(vtoxt)
+                                        Dim corpoLocale As Newtonsoft.Json.Linq.JObject = Newtonsoft.Json.JsonConvert.DeserializeObject(Of Newtonsoft.Json.Linq.JObject)(CStr(r("corpo")))
+                                        toglichiavi(corpoLocale)
                                         Dim TestoUno As String = Newtonsoft.Json.JsonConvert.SerializeObject(v)
-                                        Dim TestoDue As String = Newtonsoft.Json.JsonConvert.SerializeObject(vtoxt)
+                                        Dim TestoDue As String = Newtonsoft.Json.JsonConvert.SerializeObject(corpoLocale)
                                         If TestoUno = TestoDue Then
                                             r("ccompa") = 1
                                         Else

@@ -174,7 +174,7 @@ Partial Module MMain
         If IsNothing(Campo) AndAlso Testo.Selection.Text <> "" Then
             If FormTemplate.ComboBoxEdit1.Text <> "" Then
 
-                Dim NO As Boolean = False
+                Dim Trovata As Boolean = False
                 For Each DR As DataRow In NT.Tabella("SELECT * FROM translations WHERE [language]='" + NT.CONVAP(FormTemplate.ComboBoxEdit1.Text) + "' and [word]='" + NT.CONVAP(Testo.Selection.Text) + "'").Rows
                     ' The word is compared again in code after the query, so only rows that equal
                     ' the selection under this string comparison add a menu item.
@@ -182,13 +182,13 @@ Partial Module MMain
                         ' Tag layout is {command, TextControl, translation}; PremoBottonePOP reads
                         ' these positions, so the order must match.
                         AddHandler FM.AggiungiVocePopMenu("Translate -> " & DR("translation"), New Object() {"TRADUZIONE", Testo, DR("translation")}, My.Resources.Resources.scissors32, True).ItemClick, AddressOf PremoBottonePOP
-                        NO = True
+                        Trovata = True
                     End If
                 Next
 
                 ' Offered only when no stored translation matched. Tag layout is {command,
                 ' TextControl, FTemplate, flag}, read by position in PremoBottonePOP.
-                If Not NO Then AddHandler FM.AggiungiVocePopMenu("New Translation", New Object() {"NTRADUZIONE", Testo, FormTemplate, NO}, My.Resources.Resources.scissors32, True).ItemClick, AddressOf PremoBottonePOP
+                If Not Trovata Then AddHandler FM.AggiungiVocePopMenu("New Translation", New Object() {"NTRADUZIONE", Testo, FormTemplate, Trovata}, My.Resources.Resources.scissors32, True).ItemClick, AddressOf PremoBottonePOP
 
             Else
                 FM.VisualizzaErrore("Select language")
@@ -209,16 +209,16 @@ Partial Module MMain
                 CType(e.Item.Tag(1), FTemplate).RC.SelectedText = e.Item.Tag(2)
             Case "NTRADUZIONES"
                 With CType(e.Item.Tag(1), FTemplate)
-                    Dim LOK As String = InputBox("New translation:", .RC.Selection.Text + " (" + .ComboBoxEdit1.Text + ")")
-                    If LOK <> "" Then
-                        Dim TID As Single = FM.IDRiga("id", "translations")
+                    Dim NuovaTraduzione As String = InputBox("New translation:", .RC.Selection.Text + " (" + .ComboBoxEdit1.Text + ")")
+                    If NuovaTraduzione <> "" Then
+                        Dim NuovoID As Single = FM.IDRiga("id", "translations")
                         Dim SQL As String = "INSERT INTO translations(gguid,tid,[word],[language],[translation],id) VALUES ('" + Guid.NewGuid.ToString + "'," + NT.NTID.ToString
-                        SQL += ",'" + NT.CONVAP(.RC.Selection.Text) + "','" + NT.CONVAP(.ComboBoxEdit1.Text) + "','" + NT.CONVAP(LOK) + "'," + TID.ToString + ")"
+                        SQL += ",'" + NT.CONVAP(.RC.Selection.Text) + "','" + NT.CONVAP(.ComboBoxEdit1.Text) + "','" + NT.CONVAP(NuovaTraduzione) + "'," + NuovoID.ToString + ")"
                         If Not NT.EseguiSQL(SQL) Then
                             FM.VisualizzaErrore(Errore.MessaggioErrore)
                             Exit Sub
                         End If
-                        .RC.SelectedText = LOK
+                        .RC.SelectedText = NuovaTraduzione
                     End If
 
 
@@ -227,22 +227,22 @@ Partial Module MMain
             Case "NTRADUZIONE"
                 Dim Testo As TXTextControl.TextControl = e.Item.Tag(1)
                 Dim FT As FTemplate = e.Item.Tag(2)
-                Dim LOK As String = InputBox("New translation:", Testo.Selection.Text + " (" + FT.ComboBoxEdit1.Text + ")")
+                Dim NuovaTraduzione As String = InputBox("New translation:", Testo.Selection.Text + " (" + FT.ComboBoxEdit1.Text + ")")
                 ' An empty answer, including Cancel on the input box, saves nothing and leaves the
                 ' selection unchanged.
-                If LOK <> "" Then
+                If NuovaTraduzione <> "" Then
 
                     ' The new id is taken before the insert and written into it.
-                    Dim TID As Single = FM.IDRiga("id", "translations")
+                    Dim NuovoID As Single = FM.IDRiga("id", "translations")
                     Dim SQL As String = "INSERT INTO translations(gguid,tid,[word],[language],[translation],id) VALUES ('" + Guid.NewGuid.ToString + "'," + NT.NTID.ToString
-                    SQL += ",'" + NT.CONVAP(Testo.Selection.Text) + "','" + NT.CONVAP(FT.ComboBoxEdit1.Text) + "','" + NT.CONVAP(LOK) + "'," + TID.ToString + ")"
+                    SQL += ",'" + NT.CONVAP(Testo.Selection.Text) + "','" + NT.CONVAP(FT.ComboBoxEdit1.Text) + "','" + NT.CONVAP(NuovaTraduzione) + "'," + NuovoID.ToString + ")"
                     ' On a failed insert the method returns before touching the document, so the
                     ' text is replaced only once the translation is stored.
                     If Not NT.EseguiSQL(SQL) Then
                         FM.VisualizzaErrore(Errore.MessaggioErrore)
                         Exit Sub
                     End If
-                    Testo.Selection.Text = LOK
+                    Testo.Selection.Text = NuovaTraduzione
 
                 End If
 
