@@ -54,7 +54,7 @@ Friend Class FEstraiDati
 
     End Sub
 
-    Private Sub TextEdit1_KeyDown(sender As Object, e As KeyEventArgs) Handles ButtonEdit1.KeyDown
+    Private Sub ButtonEdit1_KeyDown(sender As Object, e As KeyEventArgs) Handles ButtonEdit1.KeyDown
         If e.KeyCode = Keys.Enter Then EseguiSQL()
     End Sub
 

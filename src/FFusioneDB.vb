@@ -40,10 +40,10 @@ Class FFusioneDB
 
 
         ' By default the range is the whole current year, up to its last second.
-        Dim Codeda As Date = New Date(Now.Year, 1, 1)
-        Dim Codea As Date = New Date(Now.Year, 12, 31, 23, 59, 59)
-        BarEditItem1.EditValue = Codeda
-        BarEditItem2.EditValue = Codea
+        Dim DataDa As Date = New Date(Now.Year, 1, 1)
+        Dim DataA As Date = New Date(Now.Year, 12, 31, 23, 59, 59)
+        BarEditItem1.EditValue = DataDa
+        BarEditItem2.EditValue = DataA
 
     End Sub
 
@@ -94,17 +94,17 @@ Class FFusioneDB
             CNA.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + ButtonEdit1.Text + ";Persist Security Info=False;Jet OLEDB:Database Password=YOUR_DB_PASSWORD"
             CNA.Open()
             'leggo le tabelle compatibili 
-            Dim serpicoCA As DataTable
+            Dim elencoTabelle As DataTable
             ' The grid's own DataTable is reused to keep the columns made in Load, and its rows
             ' are cleared so picking another file replaces the list.
-            serpicoCA = CType(GridControl3.DataSource, DataTable)
-            serpicoCA.Rows.Clear()
+            elencoTabelle = CType(GridControl3.DataSource, DataTable)
+            elencoTabelle.Rows.Clear()
 
             Dim schema As DataTable
             schema = CNA.GetOleDbSchemaTable(OleDb.OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"})
-            For Serpico1 As Integer = 0 To schema.Rows.Count - 1
+            For I As Integer = 0 To schema.Rows.Count - 1
                 Dim nometabella As String
-                nometabella = LCase(schema.Rows(Serpico1).Item("TABLE_NAME").ToString)
+                nometabella = LCase(schema.Rows(I).Item("TABLE_NAME").ToString)
 
                 Dim tabella As DataTable
                 tabella = MMain.NT.Tabella("SELECT * FROM [" & nometabella & "]", CNA)
@@ -112,15 +112,15 @@ Class FFusioneDB
                 ' gguid and ranked on tid. Names starting with so_ or lo_ are left out.
                 If Not IsNothing(tabella) AndAlso tabella.Columns.Contains("gguid") And tabella.Columns.Contains("tid") Then
                     If Mid(nometabella, 1, 3) <> "so_" And Mid(nometabella, 1, 3) <> "lo_" Then
-                        Dim nr As DataRow = serpicoCA.NewRow
+                        Dim nr As DataRow = elencoTabelle.NewRow
                         nr.Item("seleziona") = True
                         nr.Item("nometabella") = nometabella
-                        serpicoCA.Rows.Add(nr)
+                        elencoTabelle.Rows.Add(nr)
 
                     End If
                 End If
             Next
-            GridControl3.DataSource = serpicoCA
+            GridControl3.DataSource = elencoTabelle
 
 
         Catch ex As Exception
@@ -151,30 +151,30 @@ Class FFusioneDB
             CNB.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + ButtonEdit2.Text + ";Persist Security Info=False;Jet OLEDB:Database Password=YOUR_DB_PASSWORD"
             CNB.Open()
             'leggo le tabelle compatibili 
-            Dim serpicoCA As DataTable
-            serpicoCA = CType(GridControl1.DataSource, DataTable)
-            serpicoCA.Rows.Clear()
+            Dim elencoTabelle As DataTable
+            elencoTabelle = CType(GridControl1.DataSource, DataTable)
+            elencoTabelle.Rows.Clear()
             Dim schema As DataTable
             schema = CNB.GetOleDbSchemaTable(OleDb.OleDbSchemaGuid.Tables, New Object() {Nothing, Nothing, Nothing, "TABLE"})
-            For Serpico1 As Integer = 0 To schema.Rows.Count - 1
+            For I As Integer = 0 To schema.Rows.Count - 1
                 Dim nometabella As String
-                nometabella = LCase(schema.Rows(Serpico1).Item("TABLE_NAME").ToString)
+                nometabella = LCase(schema.Rows(I).Item("TABLE_NAME").ToString)
 
                 Dim tabella As DataTable
                 tabella = MMain.NT.Tabella("SELECT * FROM [" & nometabella & "]", CNB)
                 If Not IsNothing(tabella) Then
                     If tabella.Columns.Contains("gguid") And tabella.Columns.Contains("tid") Then
                         If Mid(nometabella, 1, 3) <> "so_" And Mid(nometabella, 1, 3) <> "lo_" Then
-                            Dim nr As DataRow = serpicoCA.NewRow
+                            Dim nr As DataRow = elencoTabelle.NewRow
                             nr.Item("seleziona") = True
                             nr.Item("nometabella") = nometabella
-                            serpicoCA.Rows.Add(nr)
+                            elencoTabelle.Rows.Add(nr)
 
                         End If
                     End If
                 End If
             Next
-            GridControl1.DataSource = serpicoCA
+            GridControl1.DataSource = elencoTabelle
 
 
         Catch ex As Exception
@@ -205,7 +205,7 @@ Class FFusioneDB
 
         End If
 
-        If (MsgBox("Start merge?", CType(MsgBoxStyle.Question + MsgBoxStyle.YesNo, MsgBoxStyle), MMain.NomeProgramma)) = MsgBoxResult.No Then
+        If (MsgBox("Start merge?", MsgBoxStyle.Question + MsgBoxStyle.YesNo, MMain.NomeProgramma)) = MsgBoxResult.No Then
             Exit Sub
 
         End If
@@ -226,17 +226,17 @@ Class FFusioneDB
             Dim dal, al As Double
             dal = 0.0
             al = 30000502102423
-            Dim CodeDa As Date
-            CodeDa = CDate(BarEditItem1.EditValue)
-            Dim CodeA As Date
-            CodeA = CDate(BarEditItem2.EditValue)
+            Dim DataDa As Date
+            DataDa = CDate(BarEditItem1.EditValue)
+            Dim DataA As Date
+            DataA = CDate(BarEditItem2.EditValue)
             ' The bounds are widened to whole days, both ends inclusive. For example, a start of 5
             ' Mar 14:30 becomes 5 Mar 00:00:00, and an end of 31 Dec becomes 31 Dec 23:59:59.
-            CodeDa = New Date(CodeDa.Year, CodeDa.Month, CodeDa.Day, 0, 0, 0)
-            CodeA = New Date(CodeA.Year, CodeA.Month, CodeA.Day, 23, 59, 59)
+            DataDa = New Date(DataDa.Year, DataDa.Month, DataDa.Day, 0, 0, 0)
+            DataA = New Date(DataA.Year, DataA.Month, DataA.Day, 23, 59, 59)
 
-            dal = MMain.NT.TidToNum(CodeDa)
-            al = MMain.NT.TidToNum(CodeA)
+            dal = MMain.NT.TidToNum(DataDa)
+            al = MMain.NT.TidToNum(DataA)
 
 
 

@@ -161,14 +161,13 @@ Friend Class FSplitdb
                     If NT.EseguiSQL(istruzione, CNA) = False Then Return False
 
                     'Aggiorno i campi blob
-                    For Each stcd_field As String In Fieldblob
-                        If Not IsDBNull(riga(stcd_field)) Then
-                            Dim VByte() As Byte = riga(stcd_field)
+                    For Each campoBlob As String In Fieldblob
+                        If Not IsDBNull(riga(campoBlob)) Then
+                            Dim VByte() As Byte = riga(campoBlob)
 
                             ' OLE DB binds parameters by position, not by name. Add @f before @g,
                             ' in the same order they appear in the SQL.
-                            Dim Imagecmd As New OleDbCommand("UPDATE " & NomeTabella & " SET [" & stcd_field & "]=@f WHERE GGUID=@g", CNA)
-                            Dim MS As New MemoryStream()
+                            Dim Imagecmd As New OleDbCommand("UPDATE " & NomeTabella & " SET [" & campoBlob & "]=@f WHERE GGUID=@g", CNA)
 
                             With Imagecmd
 
@@ -259,7 +258,7 @@ Friend Class FSplitdb
     ''' <summary>
     ''' Returns the extra (status) tables that follow a table's rows, as configured in so_tables.
     ''' </summary>
-    Private Function EtraiTabelleAggiuntive(NomeTabella As String) As List(Of String)
+    Private Function EstraiTabelleAggiuntive(NomeTabella As String) As List(Of String)
         Try
             Errore.reset()
 
@@ -381,7 +380,7 @@ Friend Class FSplitdb
 
                 Dim ListaTabelleConTipo As New Dictionary(Of String, String)
                 Dim TabelleCreate As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
-                Dim AssativeModus As Boolean = False
+                Dim FiltroPerData As Boolean = False
 
                 For Each ROW As DataRow In TView.Rows
 
@@ -403,7 +402,7 @@ Friend Class FSplitdb
 
 
                     TabellaCopiata = False
-                    AssativeModus = False
+                    FiltroPerData = False
 
                     ' so_/lo_ tables are copied whole no matter what is selected, and the prefix
                     ' test here ignores case. They never appear in the grid.
@@ -415,7 +414,7 @@ Friend Class FSplitdb
                         TabellaCopiata = True
 
                         ' Any export type other than "All" means the rows are filtered by date.
-                        If ListaTabelleConTipo(tabella) <> "All" Then AssativeModus = True
+                        If ListaTabelleConTipo(tabella) <> "All" Then FiltroPerData = True
 
                     End If
 
@@ -438,7 +437,7 @@ Friend Class FSplitdb
                         End If
 
                         'Se è una tabella indipendente verifico se sono presenti altre tabelle da trascinare (stati)
-                        Dim addtables As List(Of String) = EtraiTabelleAggiuntive(tabella)
+                        Dim addtables As List(Of String) = EstraiTabelleAggiuntive(tabella)
 
                         If IsNothing(addtables) Then
                             VisualizzaErrore(Errore.MessaggioErrore)
@@ -453,7 +452,7 @@ Friend Class FSplitdb
 
                         For Each riga As DataRow In TSource.Rows
                             copia = False
-                            If AssativeModus = False Then
+                            If FiltroPerData = False Then
                                 copia = True
                             Else
                                 ' In By Date mode, rows with a null tid are never copied.
@@ -517,17 +516,17 @@ Friend Class FSplitdb
                 ' Copying is deferred until every table has been scanned. Child and status gguids
                 ' found while scanning later tables can then be added to tables that were created
                 ' earlier. Only tables listed as keys in Dati get any rows.
-                Dim Table_included As New List(Of String)(Dati.Keys)
+                Dim TabelleDaCopiare As New List(Of String)(Dati.Keys)
 
                 'Copio le tabelle   (per evitare errori di dipendenze seguo l'ordine della chiavi del dictionary)
 
-                For Each Tabella_fromD As String In Table_included
+                For Each TabellaDaCopiare As String In TabelleDaCopiare
                     ' A child or additional table left unticked is created now: its rows are dragged along with their parents.
-                    If Not TabelleCreate.Contains(Tabella_fromD) AndAlso Not CreaTabella(NT.Tabella("SELECT * FROM " & Tabella_fromD, CNN), Tabella_fromD) Then
+                    If Not TabelleCreate.Contains(TabellaDaCopiare) AndAlso Not CreaTabella(NT.Tabella("SELECT * FROM " & TabellaDaCopiare, CNN), TabellaDaCopiare) Then
                         VisualizzaErrore(Errore.MessaggioErrore)
                         Exit Sub
                     End If
-                    If Not CopiaDati(Tabella_fromD, Dati(Tabella_fromD)) Then
+                    If Not CopiaDati(TabellaDaCopiare, Dati(TabellaDaCopiare)) Then
                         VisualizzaErrore(Errore.MessaggioErrore)
                         Exit Sub
                     End If
