@@ -11,10 +11,10 @@ Class CErrore
     ''' <summary>
     ''' Restores the empty state New sets, so one instance can be reused.
     ''' </summary>
-    Public Function reset()
+    Public Sub reset()
         _CodiceErrore = ""
         _MessaggioErrore = ""
-    End Function
+    End Sub
     Public Property CodiceErrore() As String
         Get
             Return _CodiceErrore

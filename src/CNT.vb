@@ -103,7 +103,7 @@ Class CNT
             If IsNothing(CON) Then CON = CN
             Dim CMD As OleDbCommand = CON.CreateCommand
             CMD.CommandText = StringaSQL
-            Dim Cont As Integer = CMD.ExecuteNonQuery()
+            CMD.ExecuteNonQuery()
         Catch ex As Exception
             Errore.CodiceErrore = "1"
             Errore.MessaggioErrore = ex.Message
@@ -116,8 +116,7 @@ Class CNT
         Dim TB As New DataTable
         Try
             If IsNothing(CON) Then CON = CN
-            Dim CMD As New OleDbCommand
-            CMD = New OleDbCommand(StringaSQL, CON)
+            Dim CMD As New OleDbCommand(StringaSQL, CON)
             CMD.CommandType = CommandType.Text
             Dim ADAP As New OleDbDataAdapter(CMD)
             ADAP.MissingSchemaAction = MissingSchemaAction.AddWithKey
@@ -452,24 +451,22 @@ Class CNT
 
             Dim Versione As Double = 0
             Dim FileUpdate As String = ""
-            Dim NomeFileEXEUpdate As DatPercorsoFile = Nothing
             Dim risultato As JObject
             For Each risultato In UpdateLeggiDati
                 Dim NomeRisultato As String = risultato("name").ToString
                 If NomeRisultato = "" OrElse NomeRisultato.IndexOfAny(Path.GetInvalidFileNameChars()) >= 0 OrElse Path.GetFileName(NomeRisultato) <> NomeRisultato Then
                     Continue For
                 End If
-                Dim tt() = Split(NomeRisultato, "_")
-                If UCase(tt(0)) = UCase(SiglaAggiornamento) Then
-                    Dim zz() = Split(tt(1), ".")
-                    If Versione < Val(zz(0)) Then
-                        Versione = Val(zz(0))
+                Dim partiNome() = Split(NomeRisultato, "_")
+                If UCase(partiNome(0)) = UCase(SiglaAggiornamento) Then
+                    Dim partiVersione() = Split(partiNome(1), ".")
+                    If Versione < Val(partiVersione(0)) Then
+                        Versione = Val(partiVersione(0))
                         FileUpdate = risultato("name").ToString
                     End If
                 End If
             Next
             If FileUpdate <> "" And Versione > VersioneInstallata Then
-                NomeFileEXEUpdate = SmontaPercorso(FileUpdate)
                 Dim wclient As New WebClient()
                 wclient.DownloadFile(U & FileUpdate, PercorsoTempUpdate & FileUpdate)
                 Using zip1 As ZipFile = ZipFile.Read(PercorsoTempUpdate & FileUpdate)
@@ -553,7 +550,7 @@ Class CNT
                     Dim CMD As OleDbCommand = CN.CreateCommand
                     CMD.CommandText = "INSERT INTO " & NomeTabella & "(gguid,utc,tidc) VALUES ('" & GGUID & "',?," & NT.NTID() & ")"
                     CMD.Parameters.AddWithValue("?", If(Username, ""))
-                    Dim Cont As Integer = CMD.ExecuteNonQuery()
+                    CMD.ExecuteNonQuery()
                 Catch ex As Exception
                     Errore.CodiceErrore = "E152"
                     Errore.MessaggioErrore = ex.Message
@@ -608,7 +605,7 @@ Class CNT
                     For Each Valore As Object In Valori
                         CMD.Parameters.AddWithValue("?", Valore)
                     Next
-                    Dim Cont As Integer = CMD.ExecuteNonQuery()
+                    CMD.ExecuteNonQuery()
 
                 Catch ex As Exception
                     Errore.CodiceErrore = "E152"
@@ -677,16 +674,16 @@ Class CNT
 
     Function AggiungiRigaVuota(ByRef Tabella As DataTable) As DataRow
         Dim Colonna As DataColumn
-        Dim rOrdine As DataRow
+        Dim NuovaRiga As DataRow
         Errore.reset()
         Try
-            rOrdine = Tabella.NewRow
+            NuovaRiga = Tabella.NewRow
 
             For Each Colonna In Tabella.Columns
-                rOrdine(Colonna.ColumnName) = ValoreDefaultRiga(Colonna)
+                NuovaRiga(Colonna.ColumnName) = ValoreDefaultRiga(Colonna)
             Next
-            Tabella.Rows.Add(rOrdine)
-            Return rOrdine
+            Tabella.Rows.Add(NuovaRiga)
+            Return NuovaRiga
         Catch ex As Exception
             Errore.CodiceErrore = "E038"
             Errore.MessaggioErrore = ex.Message

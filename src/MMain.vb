@@ -160,24 +160,24 @@ Partial Module MMain
             TabelleInfo.Add("ticket_fields")
             TabelleInfo.Add("welcome_boxes")
 
-            Dim postit As Double = 0
+            Dim chiavePermesso As Double = 0
             ' Keys are 0, 1, 2, then doubling from 4, so for cont 3 or more the key is 2^(cont-1).
             ' cont 5 gives key 16 and "00000000-0000-0000-0000-000000000005", and cont 31 gives
             ' 2^30. Keys never repeat, so Add cannot throw.
             For cont As Integer = 0 To 31
-                Dim valorepost As String = "00000000-0000-0000-0000-" & Format(cont, "000000000000")
+                Dim gguidPermesso As String = "00000000-0000-0000-0000-" & Format(cont, "000000000000")
                 If cont = 0 Then
-                    postit = 0
+                    chiavePermesso = 0
                 ElseIf cont = 1 Then
-                    postit = 1
+                    chiavePermesso = 1
                 ElseIf cont = 2 Then
-                    postit = 2
+                    chiavePermesso = 2
                 ElseIf cont = 3 Then
-                    postit = 4
+                    chiavePermesso = 4
                 Else
-                    postit *= 2
+                    chiavePermesso *= 2
                 End If
-                DatiPermessi.Add(postit, New Object() {cont, valorepost})
+                DatiPermessi.Add(chiavePermesso, New Object() {cont, gguidPermesso})
             Next
 
             ' The splash screen is skipped whenever a debugger is attached.
