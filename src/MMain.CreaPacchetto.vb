@@ -144,14 +144,14 @@ Partial Module MMain
             End If
 
             If TraduzioniExport.Count > 0 Then
-                TrK(Dati, "TWE", TitoloHome) : TrK(Dati, "DWE", TitoloHome)
-                TrK(Dati, "TBWE", TestoBottoneBenvenuto) : TrK(Dati, "TBWE2", TestoBottoneBenvenuto)
-                For Each B In Lista(Dati, "BOXW") : TrK(B, "T", Home) : TrK(B, "D", Home) : Next
+                TraduciChiave(Dati, "TWE", TitoloHome) : TraduciChiave(Dati, "DWE", TitoloHome)
+                TraduciChiave(Dati, "TBWE", TestoBottoneBenvenuto) : TraduciChiave(Dati, "TBWE2", TestoBottoneBenvenuto)
+                For Each B In Lista(Dati, "BOXW") : TraduciChiave(B, "T", Home) : TraduciChiave(B, "D", Home) : Next
                 Try
                     ' LIM is an encrypted JSON object whose keys are the data groups.
                     If Valore(Dati, "LIM") <> "" Then
                         Dim L As JObject = JObject.Parse(NT.DECRIPTA(Dati("LIM").ToString, "")), N As New JObject
-                        For Each Pr In L.Properties : N(TrV(Pr.Name, DescrizioneGruppoDati)) = Pr.Value : Next
+                        For Each Pr In L.Properties : N(TraduciTermine(Pr.Name, DescrizioneGruppoDati)) = Pr.Value : Next
                         If N.ToString <> L.ToString Then Dati("LIM") = NT.CRIPTA(N.ToString(Formatting.None), "")
                     End If
                 Catch ex As Exception
@@ -204,14 +204,14 @@ Partial Module MMain
                 For k = 0 To TB.TextFields.Count - 1
                     Dim Campo As TXTextControl.TextField = TB.TextFields(k)
                     Dim Testo As String = Replace(Replace(Campo.Text, "<", ""), ">", "")
-                    Dim Nuovo As String = TrV(Testo, EtichettaCampo)
+                    Dim Nuovo As String = TraduciTermine(Testo, EtichettaCampo)
                     If Nuovo <> Testo Then Campo.Text = Replace(Campo.Text, Testo, Nuovo) : Cambiato = True
-                    Nuovo = TrNC(Campo.Name)
+                    Nuovo = TraduciNomeCampo(Campo.Name)
                     If Nuovo <> Campo.Name Then Campo.Name = Nuovo : Cambiato = True
                 Next
                 For k = 0 To TB.Images.Count - 1
                     Dim Immagine = DirectCast(TB.Images(k), TXTextControl.Image)
-                    Dim Nuovo As String = TrNC(Immagine.Name)
+                    Dim Nuovo As String = TraduciNomeCampo(Immagine.Name)
                     If Nuovo <> Immagine.Name Then Immagine.Name = Nuovo : Cambiato = True
                 Next
                 If Cambiato Then
@@ -223,17 +223,17 @@ Partial Module MMain
             Catch ex As Exception
             End Try
         Next
-        For Each S In Lista(W, "stringhesql") : TrK(S, "tablename", NomeTabella) : Next
+        For Each S In Lista(W, "stringhesql") : TraduciChiave(S, "tablename", NomeTabella) : Next
     End Sub
 
     ''' <summary>
     ''' A text field's or image's Name holding JSON gets its NC field name translated.
     ''' </summary>
-    Private Function TrNC(Nome As String) As String
+    Private Function TraduciNomeCampo(Nome As String) As String
         If TraduzioniExport.Count = 0 OrElse InStr(Nome, "{") = 0 Then Return Nome
         Try
             Dim J As JObject = JObject.Parse(Nome), Prima As String = Valore(J, "NC")
-            TrK(J, "NC", NomeCampo)
+            TraduciChiave(J, "NC", NomeCampo)
             If Valore(J, "NC") <> Prima Then Return J.ToString(Formatting.None)
         Catch ex As Exception
         End Try
@@ -244,7 +244,7 @@ Partial Module MMain
     ''' The translation of V for the first of Tipi that has one. A value in brackets, such as
     ''' "[total]", keeps its brackets around the translated name.
     ''' </summary>
-    Private Function TrV(V As String, ParamArray Tipi() As TipOggetto) As String
+    Private Function TraduciTermine(V As String, ParamArray Tipi() As TipOggetto) As String
         For Each T In Tipi
             Dim K As String = CInt(T) & "|", N As String = NT.NPAR(V)
             If TraduzioniExport.ContainsKey(K & V) Then Return TraduzioniExport(K & V)
@@ -253,16 +253,16 @@ Partial Module MMain
         Return V
     End Function
 
-    Private Sub TrK(O As JToken, Chiave As String, ParamArray Tipi() As TipOggetto)
-        If TypeOf O Is JObject AndAlso O(Chiave)?.Type = JTokenType.String Then O(Chiave) = TrV(O(Chiave).ToString, Tipi)
+    Private Sub TraduciChiave(O As JToken, Chiave As String, ParamArray Tipi() As TipOggetto)
+        If TypeOf O Is JObject AndAlso O(Chiave)?.Type = JTokenType.String Then O(Chiave) = TraduciTermine(O(Chiave).ToString, Tipi)
     End Sub
 
     ''' <summary>
     ''' Translates the items of an array of table names.
     ''' </summary>
-    Private Sub TrA(O As JToken, Chiave As String)
+    Private Sub TraduciNomiTabelle(O As JToken, Chiave As String)
         For Each V In Lista(O, Chiave).OfType(Of JValue).ToList
-            V.Value = TrV(V.ToString, NomeTabella)
+            V.Value = TraduciTermine(V.ToString, NomeTabella)
         Next
     End Sub
 
@@ -270,18 +270,18 @@ Partial Module MMain
     ''' Translates the field references ([x], {x}, $x) in a text; with Punto a reference table.field
     ''' has its table and its field translated, as the expressions are read.
     ''' </summary>
-    Private Sub TrR(O As JToken, Chiave As String, Optional Punto As Boolean = False)
+    Private Sub TraduciRiferimenti(O As JToken, Chiave As String, Optional Punto As Boolean = False)
         If Not (TypeOf O Is JObject AndAlso O(Chiave)?.Type = JTokenType.String) Then Exit Sub
         Dim S As String = O(Chiave).ToString
         For Each El In EstraiListaCondizioni(S)
             Dim N As String = NT.NPAR(El), Nuovo As String
             If Punto AndAlso InStr(N, ".") > 0 Then
                 Dim D = Split(N, ".")
-                D(0) = TrV(D(0), NomeTabella)
-                D(1) = TrV(D(1), NomeCampo)
+                D(0) = TraduciTermine(D(0), NomeTabella)
+                D(1) = TraduciTermine(D(1), NomeCampo)
                 Nuovo = Join(D, ".")
             Else
-                Nuovo = TrV(N, NomeCampo)
+                Nuovo = TraduciTermine(N, NomeCampo)
             End If
             If Nuovo <> N Then S = Replace(S, El, Replace(El, N, Nuovo))
         Next
@@ -291,7 +291,7 @@ Partial Module MMain
     ''' <summary>
     ''' Runs Azione on the JSON held as text under Chiave and writes it back as text.
     ''' </summary>
-    Private Sub TrJ(O As JToken, Chiave As String, Azione As Action(Of JToken))
+    Private Sub TraduciJSON(O As JToken, Chiave As String, Azione As Action(Of JToken))
         If Not (TypeOf O Is JObject AndAlso O(Chiave)?.Type = JTokenType.String) Then Exit Sub
         Try
             Dim J As JToken = JToken.Parse(O(Chiave).ToString)
@@ -302,46 +302,46 @@ Partial Module MMain
     End Sub
 
     Private Sub TraduciTabella(T As JToken)
-        TrK(T, "lgroup", DescrizioneGruppoDatiTabelle) : TrK(T, "tablename", NomeTabella)
-        TrK(T, "newlabel", EtiTabellaNuovo) : TrK(T, "tablelabel", EtiTabella)
-        TrJ(T, "expressions", Sub(J)
-            For Each E In J.OfType(Of JObject) : TrK(E, "key", NomeCampo) : TrR(E, "exp", True) : Next
+        TraduciChiave(T, "lgroup", DescrizioneGruppoDatiTabelle) : TraduciChiave(T, "tablename", NomeTabella)
+        TraduciChiave(T, "newlabel", EtiTabellaNuovo) : TraduciChiave(T, "tablelabel", EtiTabella)
+        TraduciJSON(T, "expressions", Sub(J)
+            For Each E In J.OfType(Of JObject) : TraduciChiave(E, "key", NomeCampo) : TraduciRiferimenti(E, "exp", True) : Next
         End Sub)
-        TrJ(T, "param", Sub(J)
-            TrK(J, "HELP", LinkGuida) : TrK(J, "HELPM", LinkGuidaMobile)
+        TraduciJSON(T, "param", Sub(J)
+            TraduciChiave(J, "HELP", LinkGuida) : TraduciChiave(J, "HELPM", LinkGuidaMobile)
             For Each S In Lista(J, "SPLIT")
-                TrK(S, "DES", DescrizioneRipartitore) : TrK(S("DAT"), "TAA", NomeTabella)
-                For Each A In Lista(S("DAT"), "ABBI") : TrK(A, "FROM", AbbinamentoRipartitore) : Next
+                TraduciChiave(S, "DES", DescrizioneRipartitore) : TraduciChiave(S("DAT"), "TAA", NomeTabella)
+                For Each A In Lista(S("DAT"), "ABBI") : TraduciChiave(A, "FROM", AbbinamentoRipartitore) : Next
             Next
-            TrA(J, "duplications_tables") : TrA(J, "additionals_tables")
-            For Each F In Lista(J, "fields_data") : TrK(F, "field", NomeCampo) : Next
+            TraduciNomiTabelle(J, "duplications_tables") : TraduciNomiTabelle(J, "additionals_tables")
+            For Each F In Lista(J, "fields_data") : TraduciChiave(F, "field", NomeCampo) : Next
             Dim L As JToken = J("list_layout")
-            TrK(L, "title", TitoloTabella) : TrK(L, "subtitle", SottoTitoloTabella)
-            TrR(L, "title") : TrR(L, "subtitle") : TrR(L, "value")
+            TraduciChiave(L, "title", TitoloTabella) : TraduciChiave(L, "subtitle", SottoTitoloTabella)
+            TraduciRiferimenti(L, "title") : TraduciRiferimenti(L, "subtitle") : TraduciRiferimenti(L, "value")
         End Sub)
     End Sub
 
     Private Sub TraduciCampo(F As JToken)
-        TrK(F, "fieldname", NomeCampo) : TrK(F, "tablename", NomeTabella) : TrK(F, "panel", NomiPannelli)
-        TrK(F, "fieldlabel", EtichettaCampo) : TrK(F, "fieldlabel2", EtichettaCampoColonna)
-        TrJ(F, "style", Sub(J) TrK(J, "pho", Placeholder))
-        TrJ(F, "param", Sub(J)
-            For Each S In Lista(J, "state") : TrK(S, "statename", StatoDocumento) : Next
-            TrK(J, "ntab", NomeTabella) : TrAbbi(J, "ABBINEW") : TrAbbi(J, "ABBI")
-            For Each S In Lista(J, "subtab") : TrK(S, "ntab", NomeTabella) : TrAbbi(S, "ABBI") : Next
+        TraduciChiave(F, "fieldname", NomeCampo) : TraduciChiave(F, "tablename", NomeTabella) : TraduciChiave(F, "panel", NomiPannelli)
+        TraduciChiave(F, "fieldlabel", EtichettaCampo) : TraduciChiave(F, "fieldlabel2", EtichettaCampoColonna)
+        TraduciJSON(F, "style", Sub(J) TraduciChiave(J, "pho", Placeholder))
+        TraduciJSON(F, "param", Sub(J)
+            For Each S In Lista(J, "state") : TraduciChiave(S, "statename", StatoDocumento) : Next
+            TraduciChiave(J, "ntab", NomeTabella) : TraduciAbbinamenti(J, "ABBINEW") : TraduciAbbinamenti(J, "ABBI")
+            For Each S In Lista(J, "subtab") : TraduciChiave(S, "ntab", NomeTabella) : TraduciAbbinamenti(S, "ABBI") : Next
         End Sub)
     End Sub
 
-    Private Sub TrAbbi(O As JToken, Chiave As String)
-        For Each A In Lista(O, Chiave) : TrK(A, "TO", NomeCampo) : TrR(A, "FROM") : Next
+    Private Sub TraduciAbbinamenti(O As JToken, Chiave As String)
+        For Each A In Lista(O, Chiave) : TraduciChiave(A, "TO", NomeCampo) : TraduciRiferimenti(A, "FROM") : Next
     End Sub
 
-    Private Sub TrWidget(J As JToken)
+    Private Sub TraduciWidget(J As JToken)
         For Each W In Lista(J, "WIDGET")
             Dim P As JToken = W("PARAM")
-            For Each S In Lista(P, "SERIES") : TrK(S, "CDATE", NomeCampo) : TrK(S, "CNUMBER", NomeCampo) : Next
-            TrK(P, "TABLE", NomeTabella) : TrK(P, "CTEXT", TestiDashboard) : TrK(P, "TITLE", TestiDashboard)
-            TrK(P, "CDATE", NomeCampo) : TrK(P, "CNUMBER", NomeCampo)
+            For Each S In Lista(P, "SERIES") : TraduciChiave(S, "CDATE", NomeCampo) : TraduciChiave(S, "CNUMBER", NomeCampo) : Next
+            TraduciChiave(P, "TABLE", NomeTabella) : TraduciChiave(P, "CTEXT", TestiDashboard) : TraduciChiave(P, "TITLE", TestiDashboard)
+            TraduciChiave(P, "CDATE", NomeCampo) : TraduciChiave(P, "CNUMBER", NomeCampo)
         Next
     End Sub
 
@@ -350,48 +350,48 @@ Partial Module MMain
     ''' </summary>
     Private Sub TraduciVoce(X As JToken)
         Dim Tabella As String = Valore(X, "tablename")
-        TrJ(X, "cvalues", Sub(C)
+        TraduciJSON(X, "cvalues", Sub(C)
             Select Case Tabella
-                Case "so_categories" : TrK(C, "categoryname", NomeCategoria)
+                Case "so_categories" : TraduciChiave(C, "categoryname", NomeCategoria)
                 Case "so_scripts", "so_scriptslua"
-                    TrK(C, "scriptname", NomeScript)
-                    If Left(Valore(C, "tablename"), 2) <> "**" Then TrK(C, "tablename", NomeTabella)
-                Case "so_prints" : TrK(C, "printname", NomeStampa) : TrK(C, "tablename", NomeTabella)
+                    TraduciChiave(C, "scriptname", NomeScript)
+                    If Left(Valore(C, "tablename"), 2) <> "**" Then TraduciChiave(C, "tablename", NomeTabella)
+                Case "so_prints" : TraduciChiave(C, "printname", NomeStampa) : TraduciChiave(C, "tablename", NomeTabella)
                 Case "so_schemesmo"
-                    TrK(C, "schemename", NomeSchemaMobile, NomeSchema) : TrK(C, "tablename", NomeTabella)
-                    TrJ(C, "schemetable", Sub(J)
+                    TraduciChiave(C, "schemename", NomeSchemaMobile, NomeSchema) : TraduciChiave(C, "tablename", NomeTabella)
+                    TraduciJSON(C, "schemetable", Sub(J)
                         For Each S In J.OfType(Of JObject)
-                            TrK(S, "PAN", NomiPannelli) : TrK(S, "NC", NomeCampo) : TrK(S, "LAB", EtichettaCampo) : TrK(S, "LAB2", EtichettaCampoColonna)
-                            TrJ(S, "STYLE", Sub(Y) TrK(Y, "pho", Placeholder))
+                            TraduciChiave(S, "PAN", NomiPannelli) : TraduciChiave(S, "NC", NomeCampo) : TraduciChiave(S, "LAB", EtichettaCampo) : TraduciChiave(S, "LAB2", EtichettaCampoColonna)
+                            TraduciJSON(S, "STYLE", Sub(Y) TraduciChiave(Y, "pho", Placeholder))
                         Next
                     End Sub)
-                Case "so_dashboard" : TrJ(C, "param", AddressOf TrWidget)
+                Case "so_dashboard" : TraduciJSON(C, "param", AddressOf TraduciWidget)
                 Case "so_forms"
-                    TrK(C, "formlabel", NomeSezione) : TrK(C, "formgroup", NomeGruppoSezione)
-                    TrJ(C, "param", Sub(J)
+                    TraduciChiave(C, "formlabel", NomeSezione) : TraduciChiave(C, "formgroup", NomeGruppoSezione)
+                    TraduciJSON(C, "param", Sub(J)
                         For Each K In {"DGROUP", "DSTART", "DEND", "DOB", "ADAY", "DDES", "LDATE"}
-                            If Valore(J, K) <> "uta" Then TrK(J, K, NomeCampo)
+                            If Valore(J, K) <> "uta" Then TraduciChiave(J, K, NomeCampo)
                         Next
                         If TypeOf J("USERS") Is JObject Then
-                            For Each U As JProperty In J("USERS").Children : TrWidget(U.Value) : Next
+                            For Each U As JProperty In J("USERS").Children : TraduciWidget(U.Value) : Next
                         End If
                     End Sub)
-                Case "so_allocators" : TrK(C, "allocatorname", NomeRipartitore)
-                Case "so_counters" : TrK(C, "counterlabel", NomeContatore)
-                Case "so_archives" : TrK(C, "archivename", NomeArchivio)
-                Case "so_constant" : TrK(C, "constantdescription", NomeCostante)
-                Case "so_schemes" : TrK(C, "schemename", NomeSchema)
+                Case "so_allocators" : TraduciChiave(C, "allocatorname", NomeRipartitore)
+                Case "so_counters" : TraduciChiave(C, "counterlabel", NomeContatore)
+                Case "so_archives" : TraduciChiave(C, "archivename", NomeArchivio)
+                Case "so_constant" : TraduciChiave(C, "constantdescription", NomeCostante)
+                Case "so_schemes" : TraduciChiave(C, "schemename", NomeSchema)
                 Case "so_lists"
-                    TrK(C, "listname", NomeLista)
-                    TrJ(C, "listvalue", Sub(J)
-                        For Each V In J.OfType(Of JObject) : TrK(V, "v", Valorelista) : Next
+                    TraduciChiave(C, "listname", NomeLista)
+                    TraduciJSON(C, "listvalue", Sub(J)
+                        For Each V In J.OfType(Of JObject) : TraduciChiave(V, "v", Valorelista) : Next
                     End Sub)
                 Case "so_reports"
-                    TrK(C, "reportname", NomeReport) : TrK(C, "reportgroup", NomeGruppoReport)
-                    TrJ(C, "reportbody", Sub(J)
-                        For Each K In {"TAB", "STAB", "TABLE"} : TrK(J, K, NomeTabella) : Next
+                    TraduciChiave(C, "reportname", NomeReport) : TraduciChiave(C, "reportgroup", NomeGruppoReport)
+                    TraduciJSON(C, "reportbody", Sub(J)
+                        For Each K In {"TAB", "STAB", "TABLE"} : TraduciChiave(J, K, NomeTabella) : Next
                         For Each K In {"CSUBT", "CDATE", "CSEARCH", "CCHECK"}.Concat(Enumerable.Range(1, 5).SelectMany(Function(A) {"CTEXT" & A, "CNUM" & A, "CVAL" & A}))
-                            TrK(J, K, NomeCampo)
+                            TraduciChiave(J, K, NomeCampo)
                         Next
                     End Sub)
             End Select
