@@ -6,7 +6,6 @@ Imports System.Runtime.InteropServices
 Imports System.Drawing.Printing
 Imports System.Drawing
 Imports Newtonsoft.Json
-Imports TemplateBuilderN4.MMain
 Imports System.Text.RegularExpressions
 Imports System.Net.Mail
 Imports Newtonsoft.Json.Linq
